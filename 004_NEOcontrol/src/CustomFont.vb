@@ -1,0 +1,37 @@
+Imports System.Drawing
+Imports System.Drawing.Text
+Imports System.Reflection
+Imports System.Runtime.InteropServices
+
+Module CustomFont
+
+    Friend fontResource() As Byte = My.Resources.Century_Gothic
+    Friend _pfc As PrivateFontCollection = Nothing
+
+    ''' <summary>
+    ''' Each call builds a new Font over the shared family, and the caller owns and disposes it.
+    ''' </summary>
+    Public ReadOnly Property GetInstance(ByVal Size As Single, Optional ByVal Style As FontStyle = FontStyle.Regular) As Font
+
+        Get
+            If _pfc Is Nothing Then LoadFont()
+            Return New Font(_pfc.Families(0), Size, Style)
+        End Get
+
+    End Property
+
+    Private Sub LoadFont()
+        Try
+            _pfc = New PrivateFontCollection
+            ' AddMemoryFont takes an unmanaged pointer, so the resource bytes are copied out
+            ' first.
+            Dim fntData As IntPtr = Marshal.AllocCoTaskMem(fontResource.Length)
+            Marshal.Copy(fontResource, 0, fntData, fontResource.Length)
+            _pfc.AddMemoryFont(fntData, fontResource.Length)
+            Marshal.FreeCoTaskMem(fntData)
+        Catch ex As Exception
+            Dim e2 As Exception = ex
+        End Try
+    End Sub
+
+End Module

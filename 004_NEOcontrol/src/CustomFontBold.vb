@@ -1,0 +1,37 @@
+Imports System.Drawing
+Imports System.Drawing.Text
+Imports System.Reflection
+Imports System.Runtime.InteropServices
+
+Module CustomFontBold
+
+    Friend fontResource() As Byte = My.Resources.Century_Gothic_Bold
+    Friend _pfc As PrivateFontCollection = Nothing
+
+    ''' <summary>
+    ''' The embedded face is already bold, yet Style still defaults to Regular; each call returns a
+    ''' new Font for the caller to dispose.
+    ''' </summary>
+    Public ReadOnly Property GetInstance(ByVal Size As Single, Optional ByVal Style As FontStyle = FontStyle.Regular) As Font
+
+        Get
+            ' The font is loaded once on first use and shared afterwards.
+            If _pfc Is Nothing Then LoadFont()
+            Return New Font(_pfc.Families(0), Size, Style)
+        End Get
+
+    End Property
+
+    Private Sub LoadFont()
+        Try
+            _pfc = New PrivateFontCollection
+            Dim fntData As IntPtr = Marshal.AllocCoTaskMem(fontResource.Length)
+            Marshal.Copy(fontResource, 0, fntData, fontResource.Length)
+            _pfc.AddMemoryFont(fntData, fontResource.Length)
+            Marshal.FreeCoTaskMem(fntData)
+        Catch ex As Exception
+            Dim e2 As Exception = ex
+        End Try
+    End Sub
+
+End Module

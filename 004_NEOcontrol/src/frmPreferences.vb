@@ -1,0 +1,7 @@
+''' <summary>
+''' The usual define dialog for user based settings.
+''' </summary>
+''' <remarks></remarks>
+Public Class frmPreferences
+
+End Class

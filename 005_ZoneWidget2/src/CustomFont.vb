@@ -1,0 +1,51 @@
+#Region " Imports "
+
+Imports System.Drawing.Text
+Imports System.Drawing.Font
+Imports System.Runtime.InteropServices
+Imports ZoneWidget2.My.Resources
+
+#End Region
+
+Friend Module CustomFont
+
+    ' ** Contains methods to load and get instance of custom fonts.
+
+#Region " Windings "
+
+    Friend fontResource As Byte() = Resources.Century_Gothic
+    Friend _pfc As PrivateFontCollection = Nothing
+
+    ''' <summary>
+    ''' Get instance of selected font.
+    ''' </summary>
+    ''' <returns>A System.Drawing.Font object using the custom font.</returns>
+    Public ReadOnly Property GetInstance(ByVal Size As Single, ByVal Style As FontStyle) As Drawing.Font
+        Get
+            ' Built on first use, then kept for the module's lifetime.
+            If _pfc Is Nothing Then LoadFont()
+            ' Each call returns a new Font that the caller owns.
+            Return New Drawing.Font(_pfc.Families(0), Size, Style)
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Load custom font.
+    ''' </summary>
+    Private Sub LoadFont()
+        Try
+            _pfc = New PrivateFontCollection
+            ' AddMemoryFont takes an unmanaged pointer, so the bytes are copied into a block of
+            ' equal length.
+            Dim ptr = Marshal.AllocCoTaskMem(fontResource.Length)
+            Marshal.Copy(fontResource, 0, ptr, fontResource.Length)
+            _pfc.AddMemoryFont(ptr, fontResource.Length)
+            Marshal.FreeCoTaskMem(ptr)
+        Catch ex As Exception
+
+        End Try
+    End Sub
+
+#End Region
+
+End Module
