@@ -493,11 +493,7 @@ Public Class License
             _installationKey = tmpLicense.InstallationCode
             ' checkOnly is False here, so a key that is no longer valid is cleared and the emptied
             ' record is written back.
-            If Me.ValidateLicense(tmpLicense.LicenseCode) Then
-                bTmpReturn = True
-            Else
-                bTmpReturn = False
-            End If
+            bTmpReturn = Me.ValidateLicense(tmpLicense.LicenseCode)
             tmpLicense.Dispose()
             tmpLicense = Nothing
 
