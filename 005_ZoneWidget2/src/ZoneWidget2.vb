@@ -452,6 +452,8 @@ Partial Public Class ZoneWidget2
         Me.rectSrc.BorderColor = DEFAULT_ORPHAN_BACK_COLOR
         Me.rectGain.BorderColor = DEFAULT_ORPHAN_BACK_COLOR
 
+        ' A restored widget also starts as a missing zone until Exists is set.
+        pSetNonExistState()
         ' Defaults must be saved before the stored zoom is applied, because pSetZoom scales from
         ' them.
         pSaveDefaultMeasures()

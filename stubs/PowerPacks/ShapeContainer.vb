@@ -1,0 +1,106 @@
+' Stand-in for Microsoft.VisualBasic.PowerPacks.ShapeContainer and ShapeCollection (Visual Basic Power
+' Packs, not to be had here), written from its callers in ZoneWidget2 and NEOcontrol: a transparent
+' control that holds shapes, paints them back to front and hands its mouse events on to its parent.
+Imports System.Collections.ObjectModel
+Imports System.Reflection
+
+Public Class ShapeContainer
+    Inherits Control
+
+    Private ReadOnly _shapes As ShapeCollection
+
+    Public Sub New()
+        SetStyle(ControlStyles.SupportsTransparentBackColor Or ControlStyles.UserPaint Or
+                 ControlStyles.AllPaintingInWmPaint Or ControlStyles.OptimizedDoubleBuffer Or
+                 ControlStyles.ResizeRedraw, True)
+        BackColor = Color.Transparent
+        _shapes = New ShapeCollection(Me)
+    End Sub
+
+    ''' <summary>The shapes, front-most first (as in a ControlCollection).</summary>
+    Public ReadOnly Property Shapes As ShapeCollection
+        Get
+            Return _shapes
+        End Get
+    End Property
+
+    Protected Overrides Sub OnPaint(e As PaintEventArgs)
+        MyBase.OnPaint(e)
+        For i As Integer = _shapes.Count - 1 To 0 Step -1
+            If _shapes(i).Visible Then _shapes(i).DrawTo(e.Graphics)
+        Next
+    End Sub
+
+    ' The container covers its parent (docked), so the parent's mouse events come through here, in
+    ' the parent's coordinates.
+    Protected Overrides Sub OnMouseDown(e As MouseEventArgs)
+        MyBase.OnMouseDown(e)
+        ForwardToParent("OnMouseDown", e)
+    End Sub
+
+    Protected Overrides Sub OnMouseMove(e As MouseEventArgs)
+        MyBase.OnMouseMove(e)
+        ForwardToParent("OnMouseMove", e)
+    End Sub
+
+    Protected Overrides Sub OnMouseUp(e As MouseEventArgs)
+        MyBase.OnMouseUp(e)
+        ForwardToParent("OnMouseUp", e)
+    End Sub
+
+    Protected Overrides Sub OnMouseClick(e As MouseEventArgs)
+        MyBase.OnMouseClick(e)
+        ForwardToParent("OnMouseClick", e)
+    End Sub
+
+    Protected Overrides Sub OnMouseDoubleClick(e As MouseEventArgs)
+        MyBase.OnMouseDoubleClick(e)
+        ForwardToParent("OnMouseDoubleClick", e)
+    End Sub
+
+    Private Sub ForwardToParent(handler As String, e As MouseEventArgs)
+        If Parent Is Nothing Then Return
+        ' Control's On<Event> methods are protected: the parent raises its own event through it.
+        Dim m As MethodInfo = GetType(Control).GetMethod(handler, BindingFlags.Instance Or BindingFlags.NonPublic, Nothing, {GetType(MouseEventArgs)}, Nothing)
+        m.Invoke(Parent, New Object() {New MouseEventArgs(e.Button, e.Clicks, e.X + Left, e.Y + Top, e.Delta)})
+    End Sub
+
+End Class
+
+''' <summary>The shapes of one container; adding a shape sets its Parent.</summary>
+Public Class ShapeCollection
+    Inherits Collection(Of Shape)
+
+    Private ReadOnly _owner As ShapeContainer
+
+    Public Sub New(owner As ShapeContainer)
+        _owner = owner
+    End Sub
+
+    Public Sub AddRange(shapes As Shape())
+        For Each s As Shape In shapes
+            Add(s)
+        Next
+    End Sub
+
+    ''' <summary>Index of the first shape with that Name (case-insensitive), or -1.</summary>
+    Public Function IndexOfKey(key As String) As Integer
+        For i As Integer = 0 To Count - 1
+            If String.Equals(Me(i).Name, key, StringComparison.OrdinalIgnoreCase) Then Return i
+        Next
+        Return -1
+    End Function
+
+    Protected Overrides Sub InsertItem(index As Integer, item As Shape)
+        MyBase.InsertItem(index, item)
+        item.Parent = _owner
+        _owner.Invalidate()
+    End Sub
+
+    Protected Overrides Sub RemoveItem(index As Integer)
+        Me(index).Parent = Nothing
+        MyBase.RemoveItem(index)
+        _owner.Invalidate()
+    End Sub
+
+End Class
