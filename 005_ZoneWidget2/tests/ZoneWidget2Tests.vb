@@ -37,9 +37,8 @@ Public Class ZoneWidget2Tests
     End Function
 
     Private Shared Function ExistingZone() As Widget
-        Dim w As New Widget With {.ZoneId = 7, .Exists = True, .ZoneName = "Hall", .ZoneSrc = "12",
-                                  .ZoneGainMin = -60, .ZoneGainMax = 0, .ZoneGain = -30}
-        Return w
+        Return New Widget With {.ZoneId = 7, .Exists = True, .ZoneName = "Hall", .ZoneSrc = "12",
+                                .ZoneGainMin = -60, .ZoneGainMax = 0, .ZoneGain = -30}
     End Function
 
     ' A point of the lower half that no source box or dial covers.
