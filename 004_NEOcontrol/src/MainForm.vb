@@ -450,7 +450,7 @@ Public Class MainForm
 			_onDate = False
             _model = String.Empty
             ' On a failed connect the state is reset and the failure is logged as a wrong address.
-            If nbSystem.fConnect(layoutParams.ip.ToString, OEM.cAPP_NAME & " v" & Application.ProductVersion) = VASbridge.ERR_CODES.NoError Then	'changed by .OpenZoneConnection to connect system automatically (UCA plays audio by default)
+            If nbSystem.fConnect(layoutParams.ip.ToString, OEM.cAPP_NAME & " v" & Application.ProductVersion) = VASbridge.ERR_CODES.OK Then	'changed by .OpenZoneConnection to connect system automatically (UCA plays audio by default)
                 tmrUpdateNEO.Start()
             Else
                 pDisconnect()
@@ -1532,7 +1532,7 @@ L0:
                 Else
                     Exit Sub
                 End If
-                If nbSystem.fSetZonesMute(selectedZones, mute) = VASbridge.ERR_CODES.NoError Then
+                If nbSystem.fSetZonesMute(selectedZones, mute) = VASbridge.ERR_CODES.OK Then
                     If Not frmZoneMaps Is Nothing Then frmZoneMaps.pMuteZones (selectedZones, mute)
                     If Not frmZones Is Nothing Then frmZones.pMuteZones (selectedZones, mute)
                 End If
@@ -1648,7 +1648,7 @@ L0:
                 ' The views are updated only when the device accepts the whole call. The local
                 ' arrays keep the stepped values either way until a later press reloads them from
                 ' zns.
-                If Main.frmMain.nbSystem.fSetZonesVolume(selectedZones, selectedZonesGain, False) = VASbridge.ERR_CODES.NoError Then
+                If Main.frmMain.nbSystem.fSetZonesVolume(selectedZones, selectedZonesGain, False) = VASbridge.ERR_CODES.OK Then
                     If Not frmZones Is Nothing Then frmZones.pGainZones(selectedZones, selectedZonesGain)
                     If Not frmZoneMaps Is Nothing Then frmZoneMaps.pGainZones(selectedZones, selectedZonesGain)
                 End If

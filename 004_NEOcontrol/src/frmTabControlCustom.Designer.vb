@@ -35,12 +35,12 @@ Partial Class frmTabControlCustom
         Me.DockingHostToolStripPanelLeft = New AdvancedToolStrip.DockingHostToolStripPanel()
         Me.DockingHostToolStripPanelRight = New AdvancedToolStrip.DockingHostToolStripPanel()
         Me.Panel1 = New System.Windows.Forms.Panel()
-        Me.TabControlCustom1 = New NEOcontrol.TabControlCustom(Me.components)
+        Me.TabControlCustom1 = New NEOcontrol.TabControlCustom3(Me.components)
         Me.TabPage1 = New System.Windows.Forms.TabPage()
         Me.TabPage4 = New System.Windows.Forms.TabPage()
         Me.TabPage2 = New System.Windows.Forms.TabPage()
         Me.TabPage3 = New System.Windows.Forms.TabPage()
-        Me.TabControlCustom21 = New NEOcontrol.TabControlCustom2(Me.components)
+        Me.TabControlCustom21 = New NEOcontrol.TabControlCustom3(Me.components)
         Me.TabPage5 = New System.Windows.Forms.TabPage()
         Me.TabPage6 = New System.Windows.Forms.TabPage()
         Me.TabPage7 = New System.Windows.Forms.TabPage()
@@ -553,12 +553,12 @@ Partial Class frmTabControlCustom
     Friend WithEvents TabPage2 As System.Windows.Forms.TabPage
     Friend WithEvents TabPage4 As System.Windows.Forms.TabPage
     Friend WithEvents TabPage1 As System.Windows.Forms.TabPage
-    Friend WithEvents TabControlCustom1 As NEOcontrol.TabControlCustom
+    Friend WithEvents TabControlCustom1 As NEOcontrol.TabControlCustom3
     Friend WithEvents TabPage8 As System.Windows.Forms.TabPage
     Friend WithEvents TabPage7 As System.Windows.Forms.TabPage
     Friend WithEvents TabPage6 As System.Windows.Forms.TabPage
     Friend WithEvents TabPage5 As System.Windows.Forms.TabPage
-    Friend WithEvents TabControlCustom21 As NEOcontrol.TabControlCustom2
+    Friend WithEvents TabControlCustom21 As NEOcontrol.TabControlCustom3
     Friend WithEvents TabPage20 As System.Windows.Forms.TabPage
     Friend WithEvents TabPage19 As System.Windows.Forms.TabPage
     Friend WithEvents TabPage16 As System.Windows.Forms.TabPage
