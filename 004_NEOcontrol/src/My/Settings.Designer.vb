@@ -26,6 +26,15 @@ Namespace My
                 Return CType(Me("Language"),String)
             End Get
         End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("255.255.255.255")>  _
+        Public ReadOnly Property DiscoveryAddress() As String
+            Get
+                Return CType(Me("DiscoveryAddress"),String)
+            End Get
+        End Property
     End Class
 End Namespace
 

@@ -610,5 +610,192 @@ Namespace My.Resources
                 Return ResourceManager.GetString("WindowMode", resourceCulture)
             End Get
         End Property
+
+        'Zones, events and discover panes
+        Friend ReadOnly Property PaneZones() As String
+            Get
+                Return ResourceManager.GetString("PaneZones", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property PaneEvents() As String
+            Get
+                Return ResourceManager.GetString("PaneEvents", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property PaneDiscover() As String
+            Get
+                Return ResourceManager.GetString("PaneDiscover", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property ListColumnId() As String
+            Get
+                Return ResourceManager.GetString("ListColumnId", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property ListColumnZone() As String
+            Get
+                Return ResourceManager.GetString("ListColumnZone", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property ListColumnName() As String
+            Get
+                Return ResourceManager.GetString("ListColumnName", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property ListColumnDescription() As String
+            Get
+                Return ResourceManager.GetString("ListColumnDescription", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property ListColumnSourceId() As String
+            Get
+                Return ResourceManager.GetString("ListColumnSourceId", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property ListColumnSource() As String
+            Get
+                Return ResourceManager.GetString("ListColumnSource", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property ListColumnGain() As String
+            Get
+                Return ResourceManager.GetString("ListColumnGain", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property ListColumnMute() As String
+            Get
+                Return ResourceManager.GetString("ListColumnMute", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property ListColumnState() As String
+            Get
+                Return ResourceManager.GetString("ListColumnState", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property ListColumnLevel() As String
+            Get
+                Return ResourceManager.GetString("ListColumnLevel", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property ListColumnCommand() As String
+            Get
+                Return ResourceManager.GetString("ListColumnCommand", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property ListColumnAddress() As String
+            Get
+                Return ResourceManager.GetString("ListColumnAddress", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property ListColumnMAC() As String
+            Get
+                Return ResourceManager.GetString("ListColumnMAC", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property ListColumnModel() As String
+            Get
+                Return ResourceManager.GetString("ListColumnModel", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property ListColumnPlace() As String
+            Get
+                Return ResourceManager.GetString("ListColumnPlace", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property ZoneStateEMG() As String
+            Get
+                Return ResourceManager.GetString("ZoneStateEMG", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property ZoneStateFLT() As String
+            Get
+                Return ResourceManager.GetString("ZoneStateFLT", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property ZoneStateDIS() As String
+            Get
+                Return ResourceManager.GetString("ZoneStateDIS", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property ZoneSourceRemote() As String
+            Get
+                Return ResourceManager.GetString("ZoneSourceRemote", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property EventsActive() As String
+            Get
+                Return ResourceManager.GetString("EventsActive", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property EventsRunning() As String
+            Get
+                Return ResourceManager.GetString("EventsRunning", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property EventsSendTrigger() As String
+            Get
+                Return ResourceManager.GetString("EventsSendTrigger", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property DiscoverSearch() As String
+            Get
+                Return ResourceManager.GetString("DiscoverSearch", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property DiscoverConnect() As String
+            Get
+                Return ResourceManager.GetString("DiscoverConnect", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property DiscoverDisconnect() As String
+            Get
+                Return ResourceManager.GetString("DiscoverDisconnect", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property DiscoverAddress() As String
+            Get
+                Return ResourceManager.GetString("DiscoverAddress", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property DiscoverSearching() As String
+            Get
+                Return ResourceManager.GetString("DiscoverSearching", resourceCulture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property DiscoverDevicesFound() As String
+            Get
+                Return ResourceManager.GetString("DiscoverDevicesFound", resourceCulture)
+            End Get
+        End Property
     End Module
 End Namespace
