@@ -15,7 +15,15 @@ Module CustomFont
 
         Get
             If _pfc Is Nothing Then LoadFont()
-            Return New Font(_pfc.Families(0), Size, Style)
+            Dim fnt As New Font(_pfc.Families(0), Size, Style)
+            ' libgdiplus built with pango can't measure a font of a private collection (FontFamilyNotFound);
+            ' the same family by name, installed on the system, serves there.
+            Try
+                Dim h As Integer = fnt.Height
+            Catch ex As ArgumentException
+                fnt = New Font(_pfc.Families(0).Name, Size, Style)
+            End Try
+            Return fnt
         End Get
 
     End Property

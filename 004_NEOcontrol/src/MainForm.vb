@@ -1396,7 +1396,12 @@ L0:
         dockPanel.Theme.Extender.FloatWindowFactory = New CustomFloatWindowFactory()
         dockPanel.ShowDocumentIcon = False
         theme.Dispose()
-        If Not isInit Then fbLoadLayout(Main.cDEFAULT_LAYOUT_FILE_FULLPATH)
+        If Not isInit Then
+            fbLoadLayout(Main.cDEFAULT_LAYOUT_FILE_FULLPATH)
+            ' Loading closed the monitor and dropped the connection (see fbLoadLayout).
+            pCreateSystemMonitorForm()
+            If Not layoutParams.ip Is Nothing Then pConnect(layoutParams.ip.ToString)
+        End If
     End Sub
 
     Private Function fsGetLayoutParametersSerializationString() As String
@@ -1490,10 +1495,10 @@ L0:
 				iImage = 30
 				' The label is padded for vertical panels. Trim comes first so repeated moves do
 				' not keep adding spaces.
-				tsLblZonesVolume.Text = "    " & tsLblZonesVolume.Text.Trim
+				tsLblZonesVolume.Text = "    " & Trim(tsLblZonesVolume.Text)
 				tsZonesVolumeMain.GripMargin = New Padding(0, 3, 0, 3)
 			Else
-				tsLblZonesVolume.Text = tsLblZonesVolume.Text.Trim
+				tsLblZonesVolume.Text = Trim(tsLblZonesVolume.Text)
 				tsZonesVolumeMain.GripMargin = New Padding(3, 0, 3, 0)
 			End If
             tsZonesVolumeMain.ImageScalingSize = new Size(iImage, iImage)

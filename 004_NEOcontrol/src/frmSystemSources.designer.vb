@@ -163,7 +163,7 @@ Partial Class frmSystemSources
         'MuteSrc
         '
         Me.MuteSrc.FillWeight = 40.0!
-        Me.MuteSrc.FlatStyle = System.Windows.Forms.FlatStyle.Popup
+        Me.MuteSrc.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         resources.ApplyResources(Me.MuteSrc, "MuteSrc")
         Me.MuteSrc.Name = "MuteSrc"
         Me.MuteSrc.ReadOnly = True
