@@ -460,7 +460,8 @@ Partial Public Class VASbridge
             NEOref = Nothing
             _ip = String.Empty
 
-            socketUdpCommandTrigger.Close()
+            ' After a failed fConnect the device object exists but the trigger socket does not.
+            If socketUdpCommandTrigger IsNot Nothing Then socketUdpCommandTrigger.Close()
             socketUdpCommandTrigger = Nothing
         End If
     End Sub
