@@ -7,11 +7,11 @@ Imports WeifenLuo.WinFormsUI.Docking
 Public Class CustomFloatWindowFactory
     Implements DockPanelExtender.IFloatWindowFactory
 
-    Public Function CreateFloatWindow(ByVal dockPanel As DockPanel, ByVal pane As DockPane) As FloatWindow Implements DockPanelExtender.IFloatWindowFactory.CreateFloatWindow
+    Public Function CreateFloatWindow(ByVal dockPanel As WeifenLuo.WinFormsUI.Docking.DockPanel, ByVal pane As DockPane) As FloatWindow Implements DockPanelExtender.IFloatWindowFactory.CreateFloatWindow
         Return New CustomFloatWindow(dockPanel, pane)
     End Function
 
-    Public Function CreateFloatWindow(ByVal dockPanel As DockPanel, ByVal pane As DockPane, ByVal bounds As Rectangle) As FloatWindow Implements DockPanelExtender.IFloatWindowFactory.CreateFloatWindow
+    Public Function CreateFloatWindow(ByVal dockPanel As WeifenLuo.WinFormsUI.Docking.DockPanel, ByVal pane As DockPane, ByVal bounds As Rectangle) As FloatWindow Implements DockPanelExtender.IFloatWindowFactory.CreateFloatWindow
         Return New CustomFloatWindow(dockPanel, pane, bounds)
     End Function
 

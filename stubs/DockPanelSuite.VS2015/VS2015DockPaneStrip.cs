@@ -142,7 +142,13 @@ namespace WeifenLuo.WinFormsUI.Docking
             if (firstTab >= count)
                 firstTab = Math.Max(0, count - 1);
 
+            // the selected tab stays in view when the strip narrows
             bool showList;
+            int active = Tabs.IndexOf(DockPane.ActiveContent);
+            if (active >= 0 && active < firstTab)
+                firstTab = active;
+            while (active > LastVisibleDocumentTab(firstTab, out showList) && firstTab < active)
+                firstTab++;
             int lastVisible = LastVisibleDocumentTab(firstTab, out showList);
             listButton.Visible = count > 0 && showList;
 
@@ -207,7 +213,7 @@ namespace WeifenLuo.WinFormsUI.Docking
             bool showList;
             while (index > LastVisibleDocumentTab(firstTab, out showList) && firstTab < index)
                 firstTab++;
-            CalculateTabs();
+            Invalidate();
             Invalidate();
         }
 
