@@ -317,7 +317,9 @@ namespace WeifenLuo.WinFormsUI.Docking
             for (int i = 0; i < Tabs.Count; i++)
             {
                 IDockContent content = Tabs[i].Content;
-                var item = new ToolStripMenuItem(content.DockHandler.TabText) { Checked = content == DockPane.ActiveContent };
+                var item = new ToolStripMenuItem(content.DockHandler.TabText);
+                if (content == DockPane.ActiveContent)
+                    item.Font = new Font(listMenu.Font, FontStyle.Bold);
                 item.Click += (s, a) =>
                 {
                     DockPane.ActiveContent = content;
