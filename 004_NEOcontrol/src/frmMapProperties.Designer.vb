@@ -154,7 +154,6 @@ Partial Class frmMapProperties
         resources.ApplyResources(Me.nudAlphaBack, "nudAlphaBack")
         Me.nudAlphaBack.Maximum = New Decimal(New Integer() {255, 0, 0, 0})
         Me.nudAlphaBack.Name = "nudAlphaBack"
-        Me.nudAlphaBack.Value = New Decimal(New Integer() {255, 0, 0, 0})
         '
         'pbxBackColor
         '
@@ -178,6 +177,7 @@ Partial Class frmMapProperties
         Me.trbAlphaBack.Name = "trbAlphaBack"
         Me.trbAlphaBack.TickStyle = System.Windows.Forms.TickStyle.None
         Me.trbAlphaBack.Value = 255
+        Me.nudAlphaBack.Value = New Decimal(New Integer() {255, 0, 0, 0})
         '
         'lblBackColor
         '
@@ -261,7 +261,6 @@ Partial Class frmMapProperties
         resources.ApplyResources(Me.nudAlphaGrid, "nudAlphaGrid")
         Me.nudAlphaGrid.Maximum = New Decimal(New Integer() {255, 0, 0, 0})
         Me.nudAlphaGrid.Name = "nudAlphaGrid"
-        Me.nudAlphaGrid.Value = New Decimal(New Integer() {255, 0, 0, 0})
         '
         'pbxGridColor
         '
@@ -295,6 +294,7 @@ Partial Class frmMapProperties
         Me.trbAlphaGrid.Name = "trbAlphaGrid"
         Me.trbAlphaGrid.TickStyle = System.Windows.Forms.TickStyle.None
         Me.trbAlphaGrid.Value = 255
+        Me.nudAlphaGrid.Value = New Decimal(New Integer() {255, 0, 0, 0})
         '
         'nudGridX
         '

@@ -160,7 +160,7 @@ Partial Class frmSystemZoneMaps
         '
         Me.dgvZonesEMG.DataPropertyName = "EMG"
         Me.dgvZonesEMG.FillWeight = 50.0!
-        Me.dgvZonesEMG.FlatStyle = System.Windows.Forms.FlatStyle.Popup
+        Me.dgvZonesEMG.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         resources.ApplyResources(Me.dgvZonesEMG, "dgvZonesEMG")
         Me.dgvZonesEMG.Name = "dgvZonesEMG"
         Me.dgvZonesEMG.ReadOnly = True
@@ -170,7 +170,7 @@ Partial Class frmSystemZoneMaps
         '
         Me.dgvZonesFLT.DataPropertyName = "FLT"
         Me.dgvZonesFLT.FillWeight = 50.0!
-        Me.dgvZonesFLT.FlatStyle = System.Windows.Forms.FlatStyle.Popup
+        Me.dgvZonesFLT.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         resources.ApplyResources(Me.dgvZonesFLT, "dgvZonesFLT")
         Me.dgvZonesFLT.Name = "dgvZonesFLT"
         Me.dgvZonesFLT.ReadOnly = True
@@ -180,7 +180,7 @@ Partial Class frmSystemZoneMaps
         '
         Me.dgvZonesDIS.DataPropertyName = "DIS"
         Me.dgvZonesDIS.FillWeight = 50.0!
-        Me.dgvZonesDIS.FlatStyle = System.Windows.Forms.FlatStyle.Popup
+        Me.dgvZonesDIS.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         resources.ApplyResources(Me.dgvZonesDIS, "dgvZonesDIS")
         Me.dgvZonesDIS.Name = "dgvZonesDIS"
         Me.dgvZonesDIS.ReadOnly = True
@@ -194,7 +194,7 @@ Partial Class frmSystemZoneMaps
         DataGridViewCellStyle1.NullValue = False
         Me.dgvZonesMute.DefaultCellStyle = DataGridViewCellStyle1
         Me.dgvZonesMute.FillWeight = 50.0!
-        Me.dgvZonesMute.FlatStyle = System.Windows.Forms.FlatStyle.Popup
+        Me.dgvZonesMute.FlatStyle = System.Windows.Forms.FlatStyle.Flat
         resources.ApplyResources(Me.dgvZonesMute, "dgvZonesMute")
         Me.dgvZonesMute.Name = "dgvZonesMute"
         Me.dgvZonesMute.Resizable = System.Windows.Forms.DataGridViewTriState.[False]
