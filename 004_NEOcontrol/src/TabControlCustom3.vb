@@ -341,7 +341,7 @@ Public Class TabControlCustom3
                 With TabPages(id)
                     If .ImageIndex > -1 AndAlso .ImageIndex < Me.ImageList.Images.Count Then
                         _imgIndx = .ImageIndex
-                    ElseIf .ImageKey.Length > 0 AndAlso Me.ImageList.Images.ContainsKey(.ImageKey) Then
+                    ElseIf .ImageKey <> "" AndAlso Me.ImageList.Images.ContainsKey(.ImageKey) Then
                         _imgKey = .ImageKey
                     End If
                 End With
@@ -402,7 +402,7 @@ Public Class TabControlCustom3
                     tabImage = Me.ImageList.Images(.ImageIndex)
                 End If
                 ' Checked after ImageIndex, so a valid ImageKey wins when both are set.
-                If .ImageKey.Length > 0 AndAlso Me.ImageList.Images.ContainsKey(.ImageKey) Then
+                If .ImageKey <> "" AndAlso Me.ImageList.Images.ContainsKey(.ImageKey) Then
                     tabImage = Me.ImageList.Images(.ImageKey)
                 End If
             End With
@@ -412,6 +412,8 @@ Public Class TabControlCustom3
 
         rectBounds.Inflate(-Padding.X, -Padding.Y)
         rectBounds.Offset(3, 0)
+        ' Mono paints a tab once while it is added, before the tab has its size.
+        If rectBounds.Width <= 0 OrElse rectBounds.Height <= 0 Then Exit Sub
 
         ' Vertical tabs are drawn horizontally into a bitmap with width and height swapped, then
         ' rotated into place.

@@ -232,7 +232,6 @@ Partial Class frmMapProperties
         'btnOk
         '
         resources.ApplyResources(Me.btnOk, "btnOk")
-        Me.btnOk.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.btnOk.Name = "btnOk"
         Me.btnOk.UseVisualStyleBackColor = True
         '

@@ -60,9 +60,11 @@ Public Class frmMapProperties
         Dim msg As String = String.Empty
         If Not pValidateParams(msg) Then
             MsgBox(msg, MsgBoxStyle.Exclamation, OEM.cAPP_NAME)
-            ' btnOk has DialogResult OK, so resetting it to None here is what keeps the dialog
-            ' open after a failed check.
+            ' btnOk has no DialogResult of its own: Mono closes a dialog as soon as a button's
+            ' DialogResult is set, before Click runs. OK is set here only after the check.
             Me.DialogResult = DialogResult.None
+        Else
+            Me.DialogResult = DialogResult.OK
         End If
     End Sub
 

@@ -1360,6 +1360,8 @@ Public Class frmZoneMap
     Friend Sub pSelectionRectangleFinish()
         If dragSelection Then
             rectSelection.Visible = False
+            ' Back behind the widgets, so that the container no longer takes their clicks.
+            ShapeContainer1.SendToBack()
             oDraggingObject = Nothing
             tmrMapScrolling.Stop()
             ControlPaint.DrawReversibleFrame(rectSelection.RectangleToScreen(rectSelection.ClientRectangle), Color.White, FrameStyle.Dashed)
@@ -1433,8 +1435,9 @@ Public Class frmZoneMap
                 pnlMap.AutoSize = False
                 pnlMap.AutoScroll = False
                 pnlMap.AutoSizeMode = AutoSizeMode.GrowAndShrink
-                pnlMap.ClientSize = New Size(w, h)
-                pnlMap.Size = New Size(w, h)
+                ' The map size properties resize the panel and keep the size for the layout.
+                mapWidth = w
+                mapHeight = h
                 pUpdateMaxGridCoords()
             Catch ex As Exception
                 MsgBox(My.Resources.ErrorWrongValues, vbOKOnly, OEM.cAPP_NAME)
@@ -1450,7 +1453,8 @@ Public Class frmZoneMap
 
     Private Sub BackgroundImageSizeToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles BackgroundImageSizeToolStripMenuItem.Click
         If _img IsNot Nothing Then
-            pnlMap.Size = _img.Size
+            mapWidth = _img.Width
+            mapHeight = _img.Height
             pUpdateMaxGridCoords()
             For Each item As KeyValuePair(Of String, ZoneWidget2.ZoneWidget2) In Zones
                 item.Value.pPositionCorrection()
