@@ -115,7 +115,8 @@ Public Class frmSystemZoneMaps
             ' The known-type list lets the serializer read widget arrays, the widget mode enum and
             ' map bitmaps. It must stay identical to the list in GetPersistString, or saved
             ' layouts will not round-trip.
-            Dim jsonFormatter As New Json.DataContractJsonSerializer(GetType(clsNEOsystemParams), {GetType(ZoneWidget2.ZoneWidget2()), GetType(ZoneWidget2.ZoneWidget2.eZoneWidgetMode), GetType(Bitmap)})
+            ' XML, not JSON: Mono's JSON reader cannot read ISerializable types (maps, widgets, bitmaps).
+            Dim jsonFormatter As New DataContractSerializer(GetType(clsNEOsystemParams), {GetType(ZoneWidget2.ZoneWidget2()), GetType(ZoneWidget2.ZoneWidget2.eZoneWidgetMode), GetType(Bitmap)})
             Dim stream As New System.IO.MemoryStream
             Dim buffer() As Byte = New UTF8Encoding().GetBytes(paramString)
             stream.Write(buffer, 0, buffer.Length)
@@ -224,7 +225,8 @@ Public Class frmSystemZoneMaps
 
         Dim s As String = MyBase.GetPersistString
         Dim stream As New System.IO.MemoryStream
-        Dim jsonFormatter As New Json.DataContractJsonSerializer(GetType(clsNEOsystemParams), {GetType(ZoneWidget2.ZoneWidget2()), GetType(ZoneWidget2.ZoneWidget2.eZoneWidgetMode), GetType(Bitmap)})
+        ' XML, as read back in New(paramString).
+        Dim jsonFormatter As New DataContractSerializer(GetType(clsNEOsystemParams), {GetType(ZoneWidget2.ZoneWidget2()), GetType(ZoneWidget2.ZoneWidget2.eZoneWidgetMode), GetType(Bitmap)})
         Dim wNSP As New clsNEOsystemParams
         wNSP.ip = NEOsystemParams.ip
         wNSP.zoneMaps = New Dictionary(Of String, frmZoneMap)
@@ -246,7 +248,7 @@ Public Class frmSystemZoneMaps
         stream.Close()
         stream = Nothing
         sr.Close()
-        ' The persist string is the base DockContent persist string, a comma, then the JSON of the
+        ' The persist string is the base DockContent persist string, a comma, then the XML of the
         ' maps, selected tab and volume flag.
         s &= "," & ss
         jsonFormatter = Nothing
