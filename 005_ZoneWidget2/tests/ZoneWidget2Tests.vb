@@ -182,19 +182,21 @@ Public Class ZoneWidget2Tests
         menu.Close()
     End Sub
 
-    ' frmZoneMap stores widgets through GetObjectData and restores them through the serialisation
-    ' constructor.
+    ' frmSystemZoneMaps stores widgets in the layout with a DataContractSerializer, which calls
+    ' GetObjectData and restores them through the serialisation constructor.
     <Fact>
     Public Sub SerialisationRoundTripsIdPositionModeAndZoom()
-        Dim w As New Widget With {.ZoneId = 42, .Location = New Point(33, 44), .WidgetMode = Widget.eZoneWidgetMode.MIN, .Zoom = 1.5F}
-        Dim info As New SerializationInfo(GetType(Widget), New FormatterConverter())
-        w.GetObjectData(info, New StreamingContext(StreamingContextStates.All))
+        Dim w As New Widget With {.ZoneId = 42, .Location = New Point(33, 44), .WidgetMode = Widget.eZoneWidgetMode.MIN, .Zoom = 0.75F}
+        Dim serializer As New DataContractSerializer(GetType(Widget), {GetType(Widget.eZoneWidgetMode)})
+        Dim stream As New IO.MemoryStream()
+        serializer.WriteObject(stream, w)
+        stream.Position = 0
 
-        Dim r As New Widget(info, New StreamingContext(StreamingContextStates.All))
+        Dim r As Widget = DirectCast(serializer.ReadObject(stream), Widget)
         Assert.Equal(42US, r.ZoneId)
         Assert.Equal(New Point(33, 44), r.Location)
         Assert.Equal(Widget.eZoneWidgetMode.MIN, r.WidgetMode)
-        Assert.Equal(1.5F, r.Zoom)
+        Assert.Equal(0.75F, r.Zoom)
         Assert.Equal(w.Size, r.Size)
     End Sub
 
