@@ -3,7 +3,7 @@ Imports Res = NEOcontrol.My.Resources.Resources
 ''' <summary>
 ''' The device discover window (frmDiscover), opened from Tools > Device discover,
 ''' against a fresh device stand-in. The discovery goes to My.Settings.DiscoveryAddress, which the
-''' tests set to loopback.
+''' tests set to loopback (Program.Prepare).
 ''' </summary>
 Public Class DiscoverTests
     Implements IDisposable
@@ -13,8 +13,6 @@ Public Class DiscoverTests
     Private discover As frmDiscover
 
     Public Sub New()
-        ' The program's setting (default: the limited broadcast address) points the search at this machine.
-        Global.NEOcontrol.My.MySettings.Default("DiscoveryAddress") = "127.0.0.1"
         device = New DeviceStandIn
         frm = Program.StartMainForm()
     End Sub
@@ -73,8 +71,8 @@ Public Class DiscoverTests
         OpenDiscover()
         Disconnect()
         discover.tbxAddress.Text = "127.0.0"
-        Dim shown As String = WithModal(Sub() discover.tsbConnect.PerformClick(), Sub(f) f.Close())
-        Assert.Equal(Res.ErrorWrongIPAddress, shown)
+        Dim shown As List(Of String) = WithModals(Sub() discover.tsbConnect.PerformClick(), Sub(f) f.Close())
+        Assert.Equal({Res.ErrorWrongIPAddress}, shown)
         Assert.False(frm._connectionActive)
 
         discover.tbxAddress.Text = "127.0.0.1"

@@ -19,6 +19,8 @@ Friend Module Program
         Main.aLanguageOptionsTexts = New String() {Res.LanguageEnglish, Res.LanguageSpanish, Res.LanguageFrench, Res.LanguageGerman, Res.LanguageItalian, Res.LanguageTurkish, Res.LanguageSlovak, Res.LanguageRussian}
         OEM.pProcessOEMdataFiles()
         Main._license = New License.License
+        ' Device discovery goes to this machine only (the setting's default is the limited broadcast address).
+        Global.NEOcontrol.My.MySettings.Default("DiscoveryAddress") = "127.0.0.1"
         prepared = True
     End Sub
 
