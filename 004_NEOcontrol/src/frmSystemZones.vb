@@ -15,7 +15,6 @@ Public Class frmSystemZones
     Friend Event evZoneSelectionChanged(ByVal znIds() As UInt16)
 
     Private _configMode As Boolean = False
-    Private _EmgMode As Boolean = False
     Private _selectedZones() As UInt16 = {}
     ' Set while the grid is changed from code, so only the user's own selections are raised.
     Private _updating As Boolean = False
@@ -77,9 +76,8 @@ Public Class frmSystemZones
 
     Public Sub pSetEmgMode(ByVal emg As Boolean)
 
-        ' The list has no controls to lock: each row shows its zone's own emergency state, and the
-        ' volume toolbar that acts on the selection is MainForm's.
-        _EmgMode = emg
+        ' Nothing to lock here: each row shows its own zone's emergency state, and the volume
+        ' toolbar that acts on the selection is MainForm's, which it locks itself.
 
     End Sub
 
