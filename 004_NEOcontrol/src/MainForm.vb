@@ -428,9 +428,10 @@ Public Class MainForm
 		End If
 	End Sub
 
-    Private Sub MainForm2_KeyUp(sender As Object, e As KeyEventArgs) Handles Me.KeyUp
+    Private Sub MainForm2_KeyUp(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
         ' Shift+Alt+C toggles config mode. KeyPreview is set in the designer so the form sees the
-        ' keys even when a pane has focus.
+        ' keys even when a pane has focus. It acts on key-down: under Mono the main menu strip takes
+        ' the keyboard at Alt+C, so the key-up never reaches the form.
         If (e.KeyCode = Keys.C) AndAlso (e.Shift And e.Alt) Then
 			configMode = Not configMode
             pUpdateConfigMode()
@@ -1106,7 +1107,9 @@ L0:
         e.Graphics.SmoothingMode = SmoothingMode.HighSpeed
         Dim r As Rectangle = New Rectangle(0, 0, sender.Width, sender.Height)
         Dim b As LinearGradientBrush = New LinearGradientBrush(r, Color.White, Color.FromArgb(128, 128, 128), LinearGradientMode.Vertical)
-        sender.Font = CustomFont.GetInstance(9.0!, FontStyle.Regular)
+        Dim fnt As Font = CustomFont.GetInstance(9.0!, FontStyle.Regular)
+        ' Mono raises FontChanged, and so another Paint, on every assignment, even of an equal font.
+        If Not sender.Font.Equals(fnt) Then sender.Font = fnt
         g.FillRectangle(b, r)
         b.Dispose()
     End Sub

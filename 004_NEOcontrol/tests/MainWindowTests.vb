@@ -48,10 +48,10 @@ Public Class MainWindowTests
 
     <Fact>
     Public Sub ShiftAltC_TogglesConfigModeAndTheMenu()
-        Raise(frm, "OnKeyUp", New KeyEventArgs(Keys.C Or Keys.Shift Or Keys.Alt))
+        Raise(frm, "OnKeyDown", New KeyEventArgs(Keys.C Or Keys.Shift Or Keys.Alt))
         Assert.True(frm.mnuPrincipal.Visible)
         Assert.True(frm.frmSources.CloseButtonVisible)
-        Raise(frm, "OnKeyUp", New KeyEventArgs(Keys.C Or Keys.Shift Or Keys.Alt))
+        Raise(frm, "OnKeyDown", New KeyEventArgs(Keys.C Or Keys.Shift Or Keys.Alt))
         Assert.False(frm.mnuPrincipal.Visible)
     End Sub
 
