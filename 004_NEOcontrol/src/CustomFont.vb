@@ -7,6 +7,7 @@ Module CustomFont
 
     Friend fontResource() As Byte = My.Resources.Century_Gothic
     Friend _pfc As PrivateFontCollection = Nothing
+    Private _byName As Boolean = False
 
     ''' <summary>
     ''' Each call builds a new Font over the shared family, and the caller owns and disposes it.
@@ -15,12 +16,14 @@ Module CustomFont
 
         Get
             If _pfc Is Nothing Then LoadFont()
-            Dim fnt As New Font(_pfc.Families(0), Size, Style)
             ' libgdiplus built with pango can't measure a font of a private collection (FontFamilyNotFound);
             ' the same family by name, installed on the system, serves there.
+            If _byName Then Return New Font(_pfc.Families(0).Name, Size, Style)
+            Dim fnt As New Font(_pfc.Families(0), Size, Style)
             Try
                 Dim h As Integer = fnt.Height
             Catch ex As ArgumentException
+                _byName = True
                 fnt = New Font(_pfc.Families(0).Name, Size, Style)
             End Try
             Return fnt

@@ -7,6 +7,7 @@ Module CustomFontBold
 
     Friend fontResource() As Byte = My.Resources.Century_Gothic_Bold
     Friend _pfc As PrivateFontCollection = Nothing
+    Private _byName As Boolean = False
 
     ''' <summary>
     ''' The embedded face is already bold, yet Style still defaults to Regular; each call returns a
@@ -17,12 +18,14 @@ Module CustomFontBold
         Get
             ' The font is loaded once on first use and shared afterwards.
             If _pfc Is Nothing Then LoadFont()
-            Dim fnt As New Font(_pfc.Families(0), Size, Style)
             ' libgdiplus built with pango can't measure a font of a private collection (FontFamilyNotFound);
             ' the same family by name, installed on the system, serves there.
+            If _byName Then Return New Font(_pfc.Families(0).Name, Size, Style)
+            Dim fnt As New Font(_pfc.Families(0), Size, Style)
             Try
                 Dim h As Integer = fnt.Height
             Catch ex As ArgumentException
+                _byName = True
                 fnt = New Font(_pfc.Families(0).Name, Size, Style)
             End Try
             Return fnt
