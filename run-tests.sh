@@ -14,10 +14,12 @@ if [ -z "${DISPLAY:-}" ]; then
   sleep 1
 fi
 mkdir -p TestResults
+rm -f TestResults/*.xml
 passed=0; failed=0; rc=0
 for dll in $(find . -path '*/tests/bin/Debug/net48/*.Tests.dll' | sort); do
   name=$(basename "$dll" .dll)
-  mono "$runner" "$dll" -noshadow -parallel none -xml "TestResults/$name.xml" || rc=1
+  # A hung assembly is stopped after 20 minutes and counts as failed.
+  timeout 1200 mono "$runner" "$dll" -noshadow -parallel none -xml "TestResults/$name.xml" || rc=1
   if [ -f "TestResults/$name.xml" ]; then
     p=$(grep -o '<assembly [^>]*' "TestResults/$name.xml" | grep -o ' passed="[0-9]*"' | grep -o '[0-9]*')
     f=$(grep -o '<assembly [^>]*' "TestResults/$name.xml" | grep -o ' failed="[0-9]*"' | grep -o '[0-9]*')
