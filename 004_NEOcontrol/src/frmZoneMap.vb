@@ -1598,9 +1598,10 @@ Public Class frmZoneMap
     End Sub
 
     Private Sub frmZoneMap_SizeChanged(sender As Object, e As System.EventArgs) Handles Me.SizeChanged
-        If Me.Parent IsNot Nothing Then
+        ' A docked map is sized by its dock. Sizing it here too fought the dock: under Mono, whose
+        ' window system reports the docked size back later, without end.
+        If Me.Parent IsNot Nothing AndAlso Me.Dock = DockStyle.None Then
             ' Keeps the form 5 px smaller than its parent each way: 800 x 600 gives 795 x 595.
-            ' Setting the same size again raises no further change, so this does not loop.
             Me.Size = New System.Drawing.Size(Me.Parent.Size.Width - 5, Me.Parent.Size.Height - 5)
         End If
     End Sub
