@@ -93,9 +93,9 @@ Public Class DiscoverTests
     <Fact>
     Public Sub LeavingConfigMode_ClosesTheWindow()
         OpenDiscover()
-        Raise(frm, "OnKeyUp", New KeyEventArgs(Keys.C Or Keys.Shift Or Keys.Alt))
+        Raise(frm, "OnKeyDown", New KeyEventArgs(Keys.C Or Keys.Shift Or Keys.Alt))
         Assert.Same(discover, frm.frmDiscover)
-        Raise(frm, "OnKeyUp", New KeyEventArgs(Keys.C Or Keys.Shift Or Keys.Alt))
+        Raise(frm, "OnKeyDown", New KeyEventArgs(Keys.C Or Keys.Shift Or Keys.Alt))
         Assert.Null(frm.frmDiscover)
         Assert.True(discover.IsDisposed)
     End Sub

@@ -135,14 +135,6 @@ Public Class ZoneMapsTests
         Return map.Zones.Values.Where(Function(w) w.Selected).Select(Function(w) w.ZoneId).ToArray()
     End Function
 
-    Private Shared Sub Pump(ms As Integer)
-        Dim until = Date.Now.AddMilliseconds(ms)
-        While Date.Now < until
-            Application.DoEvents()
-            Threading.Thread.Sleep(10)
-        End While
-    End Sub
-
 #End Region
 
     <Fact>
@@ -285,7 +277,7 @@ Public Class ZoneMapsTests
         map.pSelectAllZones()
 
         Mouse(w1, "OnMouseDown", 5, 5)
-        Pump(150)
+        WaitFor(Function() Not map.tmrStartWzDrag.Enabled, "the drag timer")
         Mouse(w1, "OnMouseMove", 5 + 37, 5 + 23)
         Mouse(w1, "OnMouseUp", 5 + 37, 5 + 23)
         Assert.Equal(New Point(40, 20), w1.Location)
@@ -293,7 +285,7 @@ Public Class ZoneMapsTests
 
         maps.pSetConfigMode(False)
         Mouse(w1, "OnMouseDown", 5, 5)
-        Pump(150)
+        WaitFor(Function() Not map.tmrStartWzDrag.Enabled, "the drag timer")
         Mouse(w1, "OnMouseMove", 50, 50)
         Mouse(w1, "OnMouseUp", 50, 50)
         Assert.Equal(New Point(40, 20), w1.Location)
