@@ -883,6 +883,8 @@ L0:
             If File.Exists(filename) Then
                 ' The current layout is saved first, so a failed load can put it back.
                 Dim tmpFile As String = System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "temp.layout")
+                ' A fresh user folder may not hold the application-data folder yet (~/.config under Mono).
+                System.IO.Directory.CreateDirectory(System.IO.Path.GetDirectoryName(tmpFile))
 
                 pSaveLayoutToFile(tmpFile)
 
