@@ -432,6 +432,10 @@ Public Class ZoneMapsTests
             Assert.Equal(3, map.MapImageMode)
             Assert.True(map.MapGridEnabled)
             Assert.Equal({"0007"}, restored.NEOsystemParams.zoneMaps("Lobby").Zones.Keys)
+            ' Nothing empty lies over the restored widgets (the selection rectangle's container).
+            restored.Show()
+            restored.tcZoneMaps.SelectedIndex = 0
+            Assert.Same(map.Zones("0002"), map.pnlMap.GetChildAtPoint(New Point(125, 65), GetChildAtPointSkip.Invisible))
             restored.pCloseZoneMaps()
         End Using
     End Sub

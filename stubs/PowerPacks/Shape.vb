@@ -52,6 +52,7 @@ Public MustInherit Class Shape
         End Get
         Set(value As Boolean)
             Change(_visible, value)
+            If _parent IsNot Nothing Then _parent.ShapesChanged()
         End Set
     End Property
 

@@ -17,6 +17,16 @@ Public Class ShapeContainer
         _shapes = New ShapeCollection(Me)
     End Sub
 
+    ''' <summary>
+    ''' The library's container shows what lies below it, and lets it take the mouse, wherever it has
+    ''' no shape; a window (under Mono an X window) hides its siblings below, so this one steps aside
+    ''' while none of its shapes is visible.
+    ''' </summary>
+    Friend Sub ShapesChanged()
+        Visible = _shapes.Any(Function(s) s.Visible)
+        Invalidate()
+    End Sub
+
     ''' <summary>The shapes, front-most first (as in a ControlCollection).</summary>
     Public ReadOnly Property Shapes As ShapeCollection
         Get
@@ -94,13 +104,13 @@ Public Class ShapeCollection
     Protected Overrides Sub InsertItem(index As Integer, item As Shape)
         MyBase.InsertItem(index, item)
         item.Parent = _owner
-        _owner.Invalidate()
+        _owner.ShapesChanged()
     End Sub
 
     Protected Overrides Sub RemoveItem(index As Integer)
         Me(index).Parent = Nothing
         MyBase.RemoveItem(index)
-        _owner.Invalidate()
+        _owner.ShapesChanged()
     End Sub
 
 End Class
