@@ -365,7 +365,7 @@ Public Class CustomMenuStripRenderer
 
                 tFormat += TextFormatFlags.Left
 
-                Dim sf As StringFormat = New StringFormat(tFormat)
+                Dim sf As StringFormat = New StringFormat()
                 sf.LineAlignment = (System.Drawing.StringAlignment.Center Or System.Drawing.StringAlignment.Near)
 
                 ' The text starts at the text rectangle's location but takes the item's content
