@@ -56,11 +56,22 @@ namespace MELDAREL.Device.Tests
             return true;
         }
 
+        /// <summary>
+        /// A UDP port that no socket holds now, below the kernel's ephemeral range (32768 and up).
+        /// Mono binds every socket with address reuse, so the kernel may number a client's socket
+        /// with a port a device holds; that client then shares the port and misses the answers.
+        /// </summary>
         public static int FreePort()
         {
-            using (UdpClient u = new UdpClient(new IPEndPoint(IPAddress.Loopback, 0)))
-                return ((IPEndPoint)u.Client.LocalEndPoint).Port;
+            string held = File.ReadAllText("/proc/net/udp");
+            while (true)
+            {
+                int port = Interlocked.Increment(ref nextPort);
+                if (!held.Contains(":" + port.ToString("X4") + " ")) return port;
+            }
         }
+
+        private static int nextPort = 20000 + Process.GetCurrentProcess().Id % 4000 * 3;
 
         public void Dispose()
         {
