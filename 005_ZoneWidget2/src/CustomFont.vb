@@ -15,6 +15,7 @@ Friend Module CustomFont
 
     Friend fontResource As Byte() = Resources.Century_Gothic
     Friend _pfc As PrivateFontCollection = Nothing
+    Private _byName As Boolean = False
 
     ''' <summary>
     ''' Get instance of selected font.
@@ -25,7 +26,17 @@ Friend Module CustomFont
             ' Built on first use, then kept for the module's lifetime.
             If _pfc Is Nothing Then LoadFont()
             ' Each call returns a new Font that the caller owns.
-            Return New Drawing.Font(_pfc.Families(0), Size, Style)
+            ' libgdiplus built with pango can't measure a font of a private collection (FontFamilyNotFound);
+            ' the same family by name, installed on the system, serves there.
+            If _byName Then Return New Drawing.Font(_pfc.Families(0).Name, Size, Style)
+            Dim fnt As New Drawing.Font(_pfc.Families(0), Size, Style)
+            Try
+                Dim h As Integer = fnt.Height
+            Catch ex As ArgumentException
+                _byName = True
+                fnt = New Drawing.Font(_pfc.Families(0).Name, Size, Style)
+            End Try
+            Return fnt
         End Get
     End Property
 

@@ -3,8 +3,7 @@ Imports Microsoft.VisualBasic.PowerPacks
 Imports Widget = ZoneWidget2.ZoneWidget2
 
 ' Widgets sit on a shown form (Xvfb) as on a zone map; what they draw is read back from their shape
-' container. Text is not checked by pixel: under Mono's libgdiplus a PrivateFontCollection font
-' (CustomFont) draws boxes or nothing.
+' container. Text is not checked by pixel (its font depends on the installed fonts).
 Public Class ZoneWidget2Tests
     Implements IDisposable
 
