@@ -20,4 +20,24 @@ Module DatagridUtils
         e.Handled = True
     End Sub
 
+    ''' <summary>
+    ''' The grid's column widths as "w1;w2;...", kept in a pane's persist string.
+    ''' </summary>
+    Friend Function fsColumnWidths(dgv As DataGridView) As String
+        Return String.Join(";", dgv.Columns.Cast(Of DataGridViewColumn).Select(Function(c) c.Width.ToString))
+    End Function
+
+    ''' <summary>
+    ''' Gives the grid back the widths fsColumnWidths kept; columns that fill the grid keep their size.
+    ''' </summary>
+    Friend Sub pApplyColumnWidths(dgv As DataGridView, widthsString As String)
+        Dim widths() As String = widthsString.Split(";"c)
+        Dim w As Integer
+        For i As Integer = 0 To Math.Min(widths.Length, dgv.ColumnCount) - 1
+            If Integer.TryParse(widths(i), w) AndAlso w > 0 AndAlso dgv.Columns(i).AutoSizeMode <> DataGridViewAutoSizeColumnMode.Fill Then
+                dgv.Columns(i).Width = w
+            End If
+        Next
+    End Sub
+
 End Module

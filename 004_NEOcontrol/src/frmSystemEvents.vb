@@ -35,13 +35,7 @@ Public Class frmSystemEvents
 
         ' The persist string holds the trigger column widths the user left, as "w1;w2;...".
         If persistString IsNot Nothing Then
-            Dim widths() As String = persistString.Split(";"c)
-            Dim w As Integer
-            For i As Integer = 0 To Math.Min(widths.Length, dgvUdpTriggers.ColumnCount) - 1
-                If Integer.TryParse(widths(i), w) AndAlso w > 0 AndAlso dgvUdpTriggers.Columns(i).AutoSizeMode <> DataGridViewAutoSizeColumnMode.Fill Then
-                    dgvUdpTriggers.Columns(i).Width = w
-                End If
-            Next
+            DatagridUtils.pApplyColumnWidths(dgvUdpTriggers, persistString)
         End If
 
         tsbSendTrigger.Enabled = False
@@ -54,11 +48,7 @@ Public Class frmSystemEvents
     ''' Appends the trigger column widths, so a layout brings the pane back as the user left it.
     ''' </summary>
     Protected Overrides Function GetPersistString() As String
-        Dim widths(dgvUdpTriggers.ColumnCount - 1) As String
-        For i As Integer = 0 To widths.Length - 1
-            widths(i) = dgvUdpTriggers.Columns(i).Width.ToString
-        Next
-        GetPersistString = MyBase.GetPersistString() + "," + String.Join(";", widths)
+        GetPersistString = MyBase.GetPersistString() + "," + DatagridUtils.fsColumnWidths(dgvUdpTriggers)
     End Function
 
     Private Sub frmSystemEvents_Load(sender As Object, e As EventArgs) Handles Me.Load

@@ -40,13 +40,7 @@ Public Class frmSystemZones
 
         ' The persist string holds the column widths the user left, as "w1;w2;...".
         If persistString IsNot Nothing Then
-            Dim widths() As String = persistString.Split(";"c)
-            Dim w As Integer
-            For i As Integer = 0 To Math.Min(widths.Length, dgvZones.ColumnCount) - 1
-                If Integer.TryParse(widths(i), w) AndAlso w > 0 AndAlso dgvZones.Columns(i).AutoSizeMode <> DataGridViewAutoSizeColumnMode.Fill Then
-                    dgvZones.Columns(i).Width = w
-                End If
-            Next
+            DatagridUtils.pApplyColumnWidths(dgvZones, persistString)
         End If
 
         AddHandler dgvZones.CellPainting, AddressOf DatagridUtils.dataGridView1_CellPainting
@@ -57,11 +51,7 @@ Public Class frmSystemZones
     ''' Appends the column widths, so a layout brings the list back as the user left it.
     ''' </summary>
     Protected Overrides Function GetPersistString() As String
-        Dim widths(dgvZones.ColumnCount - 1) As String
-        For i As Integer = 0 To widths.Length - 1
-            widths(i) = dgvZones.Columns(i).Width.ToString
-        Next
-        GetPersistString = MyBase.GetPersistString() + "," + String.Join(";", widths)
+        GetPersistString = MyBase.GetPersistString() + "," + DatagridUtils.fsColumnWidths(dgvZones)
     End Function
 
     Private Sub frmSystemZones_Load(sender As Object, e As EventArgs) Handles Me.Load
