@@ -1,5 +1,5 @@
 #!/usr/bin/env bash
-# Builds NEOcontrol.slnxx and runs every test assembly (folders named tests) under Mono with the
+# Builds NEOcontrol.slnx and runs every test assembly (folders named tests) under Mono with the
 # xunit console runner, on the display in DISPLAY or a private Xvfb. Ends with "N passed, N failed".
 set -u
 cd "$(dirname "$0")"

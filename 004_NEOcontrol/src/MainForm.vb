@@ -377,7 +377,9 @@ Public Class MainForm
 		AddHandler frmZoneMaps.evZoneSelectionChanged, AddressOf hZoneMapsSelectionChanged
 		frmZoneMaps.pSetConfigMode(configMode)
         frmZoneMaps.pSelectZones(selectedZones)
-        frmZoneMaps.Show(dockPanel, DockState.Document)
+        ' A layout's maps are placed by dockPanel.LoadFromXml. Shown here first, the form would be
+        ' moved there with its windows made, and Mono leaves each restored widget's first window behind.
+        If persistString Is Nothing Then frmZoneMaps.Show(dockPanel, DockState.Document)
     End Sub
 
 	Private Sub MainForm_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
@@ -1258,7 +1260,6 @@ L0:
             Dim _DefaultLayoutFile As String = System.IO.Path.Combine(New String() {My.Application.Info.DirectoryPath, "Resources", "Layouts", "startup_layout"})
             success = fbLoadLayout(_DefaultLayoutFile)
         Catch ex As Exception
-        Finally
             success = False
         End Try
         Return success

@@ -148,11 +148,33 @@ Public Class MainWindowTests
             again.DefaultLayoutToolStripMenuItem.PerformClick()
             Assert.NotNull(again.frmSources)
             Assert.Equal(DockState.DockLeft, again.frmSources.DockState)
+            WaitFor(Function() again.frmSources.dgvSources.RowCount > 0 AndAlso again.frmMonitor.tbxLogging.Text.Contains("Connected to system Main building [127.0.0.1]"), "the link after Layout > Default")
             again.ClearLayoutToolStripMenuItem.PerformClick()
             Assert.Null(again.frmSources)
             Assert.Null(again.frmZones)
             Assert.NotNull(again.frmDiscover)
             Assert.NotNull(again.frmMonitor)
+        Finally
+            again.Close()
+            again.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ZoneMaps_RestoredFromTheLayout_LeaveOnlyTheMapBehindWhenAWidgetMoves()
+        WithModals(Sub() frm.frmZoneMaps.tsZonesConfig.Items("btnAddZoneMap").PerformClick(), Sub(f) DirectCast(f, frmMapProperties).btnOk.PerformClick())
+        frm.frmZoneMaps.NEOsystemParams.zoneMaps.Values.First.pAddZones({1, 2})
+        frm.frmZoneMaps.NEOsystemParams.zoneMaps.Values.First.Zones("0002").Location = New Point(120, 60)
+        frm.ExitToolStripMenuItem.PerformClick()
+        Dim again As MainForm = StartMainForm(keepSavedLayout:=True)
+        Try
+            Dim map As frmZoneMap = again.frmZoneMaps.NEOsystemParams.zoneMaps.Values.First
+            Assert.Equal(New Point(120, 60), map.Zones("0002").Location)
+            Pump(500)
+            map.Zones("0002").Location = New Point(250, 200)
+            Pump(500)
+            Dim old As New Point(170, 93)
+            Assert.Equal(DirectCast(map.pnlMap.BackgroundImage, Bitmap).GetPixel(old.X, old.Y), ScreenPixel(map.pnlMap, old))
         Finally
             again.Close()
             again.Dispose()

@@ -84,6 +84,14 @@ Friend Module Program
         Return t.GetProperty(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(target)
     End Function
 
+    ''' <summary>The colour the screen (the X server) shows at a point of a control.</summary>
+    Friend Function ScreenPixel(c As Control, p As Point) As Color
+        Using shot As New Bitmap(1, 1), g As Graphics = Graphics.FromImage(shot)
+            g.CopyFromScreen(c.PointToScreen(p), Point.Empty, New Size(1, 1))
+            Return shot.GetPixel(0, 0)
+        End Using
+    End Function
+
     Friend Function CentrePixel(img As Image) As Color
         Return DirectCast(img, Bitmap).GetPixel(img.Width \ 2, img.Height \ 2)
     End Function

@@ -269,6 +269,24 @@ Public Class ZoneMapsTests
     End Sub
 
     <Fact>
+    Public Sub ShiftRectangle_OverAWidget_LeavesItVisible()
+        Dim map = AddMap("Hall", {1})
+        Dim w = map.Zones("0001")
+        w.Location = New Point(100, 100)
+        Pump(300)
+        Dim middle As New Point(150, 133)
+        Dim widgetPixel As Color = ScreenPixel(map.pnlMap, middle)
+        Assert.NotEqual(DirectCast(map.pnlMap.BackgroundImage, Bitmap).GetPixel(middle.X, middle.Y), widgetPixel)
+
+        HoldKeys(Keys.Shift)
+        Mouse(map.pnlMap, "OnMouseDown", 20, 20)
+        Mouse(map.pnlMap, "OnMouseMove", 300, 250)
+        Pump(300)
+        Assert.Equal(widgetPixel, ScreenPixel(map.pnlMap, middle))
+        Mouse(map.pnlMap, "OnMouseUp", 300, 250)
+    End Sub
+
+    <Fact>
     Public Sub Drag_MovesTheSelectedZonesOnTheGrid_OnlyInConfigMode()
         Dim map = AddMap("Hall", {1, 2})
         map.MapGridEnabled = True

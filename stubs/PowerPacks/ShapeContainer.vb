@@ -34,6 +34,34 @@ Public Class ShapeContainer
         End Get
     End Property
 
+    ''' <summary>
+    ''' A transparent window shows its parent's background but not the sibling controls below it, as
+    ''' the widgets under a selection rectangle; those are painted here too, in their place.
+    ''' </summary>
+    Protected Overrides Sub OnPaintBackground(e As PaintEventArgs)
+        MyBase.OnPaintBackground(e)
+        If Parent Is Nothing Then Return
+        For i As Integer = Parent.Controls.Count - 1 To Parent.Controls.GetChildIndex(Me) + 1 Step -1
+            Dim below As Control = Parent.Controls(i)
+            If below.Visible AndAlso below.Bounds.IntersectsWith(Bounds) Then PaintControl(below, e.Graphics, New Point(below.Left - Left, below.Top - Top))
+        Next
+    End Sub
+
+    ''' <summary>Paints a control and its children at offset, as its own paint events would.</summary>
+    Private Sub PaintControl(c As Control, g As Graphics, offset As Point)
+        Dim state As Drawing2D.GraphicsState = g.Save()
+        g.TranslateTransform(offset.X, offset.Y)
+        g.IntersectClip(New Rectangle(Point.Empty, c.Size))
+        Using pe As New PaintEventArgs(g, New Rectangle(Point.Empty, c.Size))
+            InvokePaintBackground(c, pe)
+            InvokePaint(c, pe)
+        End Using
+        g.Restore(state)
+        For i As Integer = c.Controls.Count - 1 To 0 Step -1
+            If c.Controls(i).Visible Then PaintControl(c.Controls(i), g, New Point(offset.X + c.Controls(i).Left, offset.Y + c.Controls(i).Top))
+        Next
+    End Sub
+
     Protected Overrides Sub OnPaint(e As PaintEventArgs)
         MyBase.OnPaint(e)
         For i As Integer = _shapes.Count - 1 To 0 Step -1
