@@ -163,8 +163,9 @@ Public Class MainWindowTests
     <Fact>
     Public Sub ZoneMaps_RestoredFromTheLayout_LeaveOnlyTheMapBehindWhenAWidgetMoves()
         WithModals(Sub() frm.frmZoneMaps.tsZonesConfig.Items("btnAddZoneMap").PerformClick(), Sub(f) DirectCast(f, frmMapProperties).btnOk.PerformClick())
-        frm.frmZoneMaps.NEOsystemParams.zoneMaps.Values.First.pAddZones({1, 2})
-        frm.frmZoneMaps.NEOsystemParams.zoneMaps.Values.First.Zones("0002").Location = New Point(120, 60)
+        Dim saved As frmZoneMap = frm.frmZoneMaps.NEOsystemParams.zoneMaps.Values.First
+        saved.pAddZones({1, 2})
+        saved.Zones("0002").Location = New Point(120, 60)
         frm.ExitToolStripMenuItem.PerformClick()
         Dim again As MainForm = StartMainForm(keepSavedLayout:=True)
         Try
