@@ -387,7 +387,7 @@ Partial Public Class VASbridge
                 Throw New VASbridgeException(My.Resources.ExTxtNoZones)
             End If
 
-            If zoneId > NEOref.NeoConfig.zm.zones.Length Then
+            If zoneId < 1 Or zoneId > NEOref.NeoConfig.zm.zones.Length Then
                 Throw New VASbridgeException(My.Resources.ExTxtZoneDoesntExist)
             End If
 
@@ -415,7 +415,7 @@ Partial Public Class VASbridge
                 Throw New VASbridgeException(My.Resources.ExTxtNoZones)
             End If
 
-            If zoneId > NEOref.NeoConfig.zm.zones.Length Then
+            If zoneId < 1 Or zoneId > NEOref.NeoConfig.zm.zones.Length Then
                 Throw New VASbridgeException(My.Resources.ExTxtZoneDoesntExist)
             End If
 
@@ -443,7 +443,7 @@ Partial Public Class VASbridge
                 Throw New VASbridgeException(My.Resources.ExTxtNoZones)
             End If
 
-            If zoneId > NEOref.NeoConfig.zm.zones.Length Then
+            If zoneId < 1 Or zoneId > NEOref.NeoConfig.zm.zones.Length Then
                 Throw New VASbridgeException(My.Resources.ExTxtZoneDoesntExist)
             End If
 
@@ -490,13 +490,13 @@ Partial Public Class VASbridge
             Return value
         End Get
         Set(value As SByte)
-            ' Ids of 101 and above fall through with no call and no exception.
+            ' Ids of 101 and above throw, as in the getter.
             If srcId < COBRANET_FIRST_SOURCE Then
                 If NEOref.NeoConfig.zm.sources Is Nothing Then
                     Throw New VASbridgeException(My.Resources.ExTxtNoSources)
                 End If
 
-                If srcId > NEOref.NeoConfig.zm.sources.Length Then
+                If srcId < 1 Or srcId > NEOref.NeoConfig.zm.sources.Length Then
                     Throw New VASbridgeException(My.Resources.ExTxtSourceDoesntExist)
                 End If
 
@@ -519,6 +519,8 @@ Partial Public Class VASbridge
                 If tmpRes("state") <> NEO240EN.NEO_RESULT.OK Then
                     Throw New VASbridgeException(tmpRes("state").ToString)
                 End If
+            Else
+                Throw New VASbridgeException(My.Resources.ExTxtSourceDoesntExist)
             End If
         End Set
     End Property
@@ -563,7 +565,7 @@ Partial Public Class VASbridge
                     Throw New VASbridgeException(My.Resources.ExTxtNoSources)
                 End If
 
-                If srcId > NEOref.NeoConfig.zm.sources.Length Then
+                If srcId < 1 Or srcId > NEOref.NeoConfig.zm.sources.Length Then
                     Throw New VASbridgeException(My.Resources.ExTxtSourceDoesntExist)
                 End If
 
@@ -584,6 +586,8 @@ Partial Public Class VASbridge
                 If tmpRes("state") <> NEO240EN.NEO_RESULT.OK Then
                     Throw New VASbridgeException(tmpRes("state").ToString)
                 End If
+            Else
+                Throw New VASbridgeException(My.Resources.ExTxtSourceDoesntExist)
             End If
         End Set
     End Property

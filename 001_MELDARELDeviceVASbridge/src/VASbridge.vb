@@ -308,8 +308,8 @@ Partial Public Class VASbridge
 #Region "Properties"
 
     ''' <summary>
-    ''' The setter forwards only to the current device object. fConnect does not pass
-    ''' WorkingPath on to the instance it creates.
+    ''' The setter forwards to the current device object, and fConnect passes WorkingPath on to
+    ''' the instance it creates.
     ''' </summary>
     Public Property WorkingPath As String
         Get
@@ -381,11 +381,15 @@ Partial Public Class VASbridge
         Dim tmp_res As New Collection
 
         Try
-            ' A reconnect releases the previous device object before the new address is
-            ' parsed, so after a failed reconnect the old connection is gone.
+            ' A reconnect releases the previous device object and trigger socket before the new
+            ' address is parsed, so after a failed reconnect the old connection is gone.
             If NEOref IsNot Nothing Then
                 NEOref.Dispose()
                 NEOref = Nothing
+            End If
+            If socketUdpCommandTrigger IsNot Nothing Then
+                socketUdpCommandTrigger.Close()
+                socketUdpCommandTrigger = Nothing
             End If
 
             Dim addr As IPAddress = Nothing
@@ -393,6 +397,7 @@ Partial Public Class VASbridge
             If IPAddress.TryParse(ip, addr) Then
 
                 NEOref = New NEO240EN
+                If _workingPath <> String.Empty Then NEOref.NEOLDAWorkingPath = _workingPath
                 NEOref.foSetTimeAutoUpdateEnable(False)
 
                 AddHandler NEOref.data_On_Date, AddressOf hOnDate

@@ -322,9 +322,9 @@ Public Class CustomMenuStripRenderer
         ' The font size follows the item, but the style is always Regular, so bold or italic set
         ' on an item is not shown.
         Dim font__1 As Font = CustomFont.GetInstance(e.Item.Font.Size, FontStyle.Regular)
-        ' Every "&" is removed, not only mnemonic markers. "&File" becomes "File", and "A && B"
-        ' becomes "A  B", with both ampersands gone.
-        Dim text As String = e.Text.Replace("&", [String].Empty)
+        ' Mnemonic markers are removed and an escaped "&&" stays one ampersand. "&File" becomes
+        ' "File", and "A && B" becomes "A & B".
+        Dim text As String = e.Text.Replace("&&", vbNullChar).Replace("&", [String].Empty).Replace(vbNullChar, "&")
         Dim textRectangle As Rectangle = e.TextRectangle
         ' Non-drop-down text is laid out in a box the size of the whole strip, so it is not cut
         ' off at the item's width.
@@ -390,8 +390,8 @@ Public Class CustomMenuStripRenderer
         Dim cFore As Color = Color.FromArgb(0, 0, 0)
         Dim b1 As New Pen(cFore)
 
-        ' The border follows e.ClipRectangle, the area being repainted.
-        Dim rcBorder As Rectangle = New Rectangle(e.ClipRectangle.X, e.ClipRectangle.Y, e.ClipRectangle.Width, e.ClipRectangle.Height)
+        ' The border follows the whole control, not only the area being repainted.
+        Dim rcBorder As Rectangle = New Rectangle(0, 0, sender.Width - 1, sender.Height - 1)
 
         e.ClipRectangle.Inflate(1, 1)
 
@@ -406,8 +406,8 @@ Public Class CustomMenuStripRenderer
         Dim gColor As Color = Color.FromArgb(128, 128, 128)
         Dim b As New Pen(gColor)
 
-        ' Inset by one pixel on each side: a 0,0,80,22 clip area gives a border at 1,1,78,20.
-        Dim rcBorder As Rectangle = e.ClipRectangle
+        ' Inset by one pixel on each side: an 80 x 22 button gives a border at 1,1,78,20.
+        Dim rcBorder As Rectangle = New Rectangle(0, 0, sender.Width, sender.Height)
         rcBorder.Inflate(-1, -1)
 
         e.Graphics.DrawRectangle(b, rcBorder)

@@ -75,6 +75,8 @@ Public Class MainForm
     Friend selectedZonesGain() As SByte = {}
     Friend selectedZonesGainMax() As SByte = {}
     Friend selectedZonesGainMin() As SByte = {}
+    ' The zones, sorted, that the three gain arrays were built for.
+    Private selectedZonesGainIds() As UShort = {}
 
 	Friend frmMonitor As frmSystemMonitor
     Friend frmSources As frmSystemSources
@@ -310,8 +312,8 @@ Public Class MainForm
 
 		AddHandler frmDiscover.FormClosed, Sub() hDiscoverFormClose()
 		frmDiscover.Show(dockPanel, New Rectangle(0, 0, 640, 480))
-        frmDiscover.Width = cTMR_ZN_VOL_CHANGE_INIT
-        frmDiscover.Height = cTMR_ZN_VOL_CHANGE_INIT
+        frmDiscover.Width = 640
+        frmDiscover.Height = 480
 
 	End Sub
 
@@ -1196,6 +1198,9 @@ L0:
         loadLayout.InitialDirectory = System.Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
         If loadLayout.ShowDialog() = DialogResult.OK Then
             success = fbLoadLayout(loadLayout.FileName)
+        Else
+            ' Nothing was loaded, so the panes and the monitor stay as they are.
+            Exit Sub
         End If
         Dim floatingWindows() As FloatWindow = dockPanel.FloatWindows.ToArray
         For Each fw In floatingWindows
@@ -1558,11 +1563,11 @@ L0:
     ''' </summary>
     Private Sub btnZoneMainZnVolUpDown_MouseDown(sender As Object, e As MouseEventArgs) Handles btnZoneMainZnVolDown.MouseDown, btnZoneMainZnVolUp.MouseDown
         If Not selectedZones Is Nothing AndAlso selectedZones.Length > 0 Then
-            ' The gain arrays are rebuilt from zns only while no safe-update countdown is running.
-            ' During a ramp, and for about two seconds after the last step, later presses keep
-            ' stepping the local values instead of reloading ones the device may not have reported
-            ' back yet.
-            If Not tmrSafeZonesUpdate.Enabled Then
+            ' The gain arrays are rebuilt from zns when no safe-update countdown is running, or when
+            ' they were built for another selection. During a ramp, and for about two seconds after
+            ' the last step, later presses on the same zones keep stepping the local values instead
+            ' of reloading ones the device may not have reported back yet.
+            If Not tmrSafeZonesUpdate.Enabled OrElse Not selectedZones.OrderBy(Function(z) z).SequenceEqual(selectedZonesGainIds) Then
                 ' The sort works in place on whatever array was last assigned to selectedZones,
                 ' including one handed in by a selection event. The three gain arrays are filled
                 ' in this sorted order, so index vu means the same zone in all four arrays.
@@ -1582,6 +1587,7 @@ L0:
                     End If
                 Next
 				_mtxZonesUpdate.ReleaseMutex()
+                selectedZonesGainIds = CType(selectedZones.Clone, UShort())
             End If
             If sender.Equals(btnZoneMainZnVolUp) Then
                 tmrZnVolChangeUp.Interval = cTMR_ZN_VOL_CHANGE_INIT

@@ -128,8 +128,9 @@ Public Class TabControlCustom3
     Dim _SourceTabPage As TabPage = Nothing
 
     Protected Overrides Sub OnSelecting(ByVal e As System.Windows.Forms.TabControlCancelEventArgs)
-        ' A Shift+click starts a drag, so the tab must not also become selected.
-        If My.Computer.Keyboard.ShiftKeyDown Then
+        ' A Shift+click starts a drag when dragging is enabled, so the tab must not also become
+        ' selected.
+        If _enableDragTabs AndAlso My.Computer.Keyboard.ShiftKeyDown Then
             e.Cancel = True
         End If
         MyBase.OnSelecting(e)
@@ -451,12 +452,14 @@ Public Class TabControlCustom3
             Using g As Graphics = Graphics.FromImage(tabBmp)
                 g.SmoothingMode = Drawing2D.SmoothingMode.HighQuality
 
-                If bTagSelected And (id <> SelectedIndex) Then
-                    textBackColor = _defaultTaggedSelectionColor
-                    TextRenderer.DrawText(g, TabPages(id).Text, New Font(Font, FontStyle.Bold), textRect, textForeColor, textBackColor, textFlags)
-                Else
-                    TextRenderer.DrawText(g, TabPages(id).Text, New Font(Font, FontStyle.Bold), textRect, textForeColor, textBackColor, textFlags)
-                End If
+                Using boldFont As New Font(Font, FontStyle.Bold)
+                    If bTagSelected And (id <> SelectedIndex) Then
+                        textBackColor = _defaultTaggedSelectionColor
+                        TextRenderer.DrawText(g, TabPages(id).Text, boldFont, textRect, textForeColor, textBackColor, textFlags)
+                    Else
+                        TextRenderer.DrawText(g, TabPages(id).Text, boldFont, textRect, textForeColor, textBackColor, textFlags)
+                    End If
+                End Using
 
                 If bTagEmg And bTagFlt Then
                     Dim closeButtonRect0 As New Rectangle(contentRect.Right - CloseButtonHeight, 0, CloseButtonHeight, CloseButtonHeight)
@@ -530,8 +533,8 @@ Public Class TabControlCustom3
     End Sub
 
     ''' <summary>
-    ''' Rectangle used to hit-test a close click in WndProc. It is computed from the raw tab
-    ''' rectangle for each alignment.
+    ''' Rectangle used to hit-test a close click in WndProc. It is where DrawTabContent draws the
+    ''' button: inside the tab rectangle less Padding, shifted 3 px right, 2 px from its far end.
     ''' </summary>
     Private Function GetCloseButtonRect(ByVal id As Integer) As Rectangle
         Dim tabRect As Rectangle = GetTabRect(id)
@@ -539,20 +542,22 @@ Public Class TabControlCustom3
 
         Select Case Alignment
             Case TabAlignment.Left
-                closeButtonRect.Offset((tabRect.Width - closeButtonRect.Width) \ 2, 0)
+                closeButtonRect.Offset((tabRect.Width - closeButtonRect.Width) \ 2 + 3, Padding.Y + 2)
 
             Case TabAlignment.Right
-                closeButtonRect.Offset((tabRect.Width - closeButtonRect.Width) \ 2, tabRect.Height - closeButtonRect.Height)
+                closeButtonRect.Offset((tabRect.Width - closeButtonRect.Width) \ 2 + 3, tabRect.Height - closeButtonRect.Height - Padding.Y - 2)
             Case Else
-                closeButtonRect.Offset(tabRect.Width - closeButtonRect.Width, (tabRect.Height - closeButtonRect.Height) \ 2)
+                closeButtonRect.Offset(tabRect.Width - closeButtonRect.Width - Padding.X + 1, (tabRect.Height - closeButtonRect.Height) \ 2)
         End Select
         Return closeButtonRect
     End Function
 
     Public Sub DrawTabs()
-        For i As Integer = 0 To TabCount - 1
-            DrawTabContent(Me.CreateGraphics, i)
-        Next i
+        Using g As Graphics = Me.CreateGraphics
+            For i As Integer = 0 To TabCount - 1
+                DrawTabContent(g, i)
+            Next i
+        End Using
     End Sub
 
 End Class

@@ -42,12 +42,14 @@ Module Utils
         ' For example, a 27 px box with em height 2048 and line spacing 2560 gives 20 * 2048 /
         ' 2560 = 16 px.
         Dim newEmHeight As Single = (Height - 7) * ascent / spacing
-        _GetFontForTextBoxHeight = New Font(_GetFontForTextBoxHeight.FontFamily, newEmHeight, _GetFontForTextBoxHeight.Style, GraphicsUnit.Pixel)
+        ' The pixel-unit font above was needed only for the measures, so it is released here.
+        _GetFontForTextBoxHeight.Dispose()
+        _GetFontForTextBoxHeight = New Font(OriginalFont.FontFamily, newEmHeight, OriginalFont.Style, GraphicsUnit.Pixel)
         Return _GetFontForTextBoxHeight
     End Function
 
     Public Function fsPathShortener(ByVal path As String) As String
-        Dim regex As String = "^(w+:|)([^]+[^]+).*([^]+[^]+)$"
+        Dim regex As String = "^(\w+:|)(\\[^\\]+\\[^\\]+\\).*(\\[^\\]+\\[^\\]+)$"
         Dim newPath As String = "$1$2...$3"
         Dim fs_PathShortener As String
         If System.Text.RegularExpressions.Regex.IsMatch(path, regex) Then

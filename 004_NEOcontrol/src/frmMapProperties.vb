@@ -37,7 +37,10 @@ Public Class frmMapProperties
                 Try
                     ' An unreadable file lands in the Catch, leaving the current preview and
                     ' button states untouched.
-                    bmp = New Bitmap(dlgFileOpen.FileName)
+                    ' A copy in memory, so the file is not held open for the bitmap's lifetime.
+                    Using fileBmp As New Bitmap(dlgFileOpen.FileName)
+                        bmp = New Bitmap(fileBmp)
+                    End Using
                 Catch ex As Exception
                     MsgBox(My.Resources.ErrorImgMapFileNotValid, MsgBoxStyle.Critical, OEM.cAPP_NAME)
                     b = False
@@ -173,7 +176,9 @@ Public Class frmMapProperties
         ' draw color layer
         g.FillRectangle(brush, -1, -1, pbx.Width, pbx.Height)
 
+        Dim oldImg As Image = pbx.Image
         pbx.Image = bmpImg
+        If oldImg IsNot Nothing Then oldImg.Dispose()
         brush.Dispose()
         g.Dispose()
 

@@ -403,10 +403,10 @@ L0:
                     sVol = dgvSources.SelectedRows(i).Cells(GainSrc.Index).Value + bDelta
                     If sVol <= 10 And sVol >= -100 Then
                         dgvSources.SelectedRows(i).Cells(GainSrc.Index).Value = sVol
-                        ReDim Preserve uaSrcIds(i)
-                        ReDim Preserve saVols(i)
-                        uaSrcIds(i) = uSrcId
-                        saVols(i) = sVol
+                        ReDim Preserve uaSrcIds(uaSrcIds.Length)
+                        ReDim Preserve saVols(saVols.Length)
+                        uaSrcIds(uaSrcIds.Length - 1) = uSrcId
+                        saVols(saVols.Length - 1) = sVol
                     End If
                 End If
             Next

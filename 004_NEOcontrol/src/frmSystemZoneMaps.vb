@@ -262,6 +262,9 @@ Public Class frmSystemZoneMaps
         ' The shared dialog is not owned by the form's component container, so it is closed
         ' explicitly.
         If ZoneMapProperties IsNot Nothing Then ZoneMapProperties.Close()
+        ' A pending update request would otherwise fire on the closed form.
+        tmrSafeZonesUpdate.Stop()
+        tmrSafeZonesUpdate.Dispose()
         If _mtxNeedUpdate IsNot Nothing Then
             _mtxNeedUpdate.Dispose()
             _mtxNeedUpdate = Nothing
@@ -1114,7 +1117,7 @@ Public Class frmSystemZoneMaps
     End Sub
 
     Public Sub pResetTabMapsIcons()
-        If tcZoneMaps.TabCount > 1 Then
+        If tcZoneMaps.TabCount > 0 Then
             For wTabIndex As Integer = 0 To tcZoneMaps.TabCount - 1
                 tcZoneMaps.TabPages(wTabIndex).ImageIndex = 1
             Next
@@ -1157,7 +1160,7 @@ Public Class frmSystemZoneMaps
         Try
 
             For Each map As frmZoneMap In NEOsystemParams.zoneMaps.Values
-                If allTabs OrElse map.Text <> tcZoneMaps.SelectedTab.Text Then
+                If allTabs OrElse map.Text <> tcZoneMaps.SelectedTab.Text.Trim Then
                     map.pZoneSelection(ids, True)
                     If map.Parent IsNot Nothing Then
                         If map.SelectedZonesCount > 0 Then

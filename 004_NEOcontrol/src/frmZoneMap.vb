@@ -473,8 +473,8 @@ Public Class frmZoneMap
     Public Sub pSelectZonesWithSource(ByVal srcIds() As Byte)
         If Zones IsNot Nothing AndAlso Zones.Count > 0 Then
             ' An empty srcIds selects zones whose source is 0; otherwise zones whose source is in
-            ' srcIds are selected. Zones whose ZoneSrc does not parse as a Byte are skipped, and
-            ' zones that do not exist are deselected.
+            ' srcIds are selected and every other existing zone is deselected. Zones whose ZoneSrc
+            ' does not parse as a Byte are skipped, and zones that do not exist are deselected.
             Dim noSrcMode As Boolean = srcIds.Length = 0
             Dim sel As Boolean = False
             _selectedZones.Clear()
@@ -494,6 +494,8 @@ Public Class frmZoneMap
                             Dim zoneStrKey As String = String.Format("{0:0000}", Zones.Values(i).ZoneId)
                             Zones.Values(i).Selected = True
                             _selectedZones.Add(zoneStrKey, zoneStrKey)
+                        Else
+                            Zones.Values(i).Selected = False
                         End If
                     End If
                 Else
@@ -584,7 +586,11 @@ Public Class frmZoneMap
             Dim wzOffsetY As Integer = 0
             Dim numWidgetsToAdd As Integer = ids.Length
             If numWidgetsToAdd > 0 Then
+                ' The added zones become the selection, so the zones selected before are unmarked.
                 _selectedZones.Clear()
+                For Each wzSelected As ZoneWidget2.ZoneWidget2 In Zones.Values
+                    wzSelected.Selected = False
+                Next
                 ' Sorts the caller's array in place, so widgets are laid out in ascending id
                 ' order.
                 Array.Sort(ids)
@@ -593,6 +599,7 @@ Public Class frmZoneMap
                 Dim wzKey As String = String.Format("{0:0000}", ids(i - 1))
                 ' An id already on the map is only added to the selection and keeps its position.
                 If Zones.ContainsKey(wzKey) Then
+                    Zones(wzKey).Selected = True
                     _selectedZones.Add(wzKey, wzKey)
                     Continue For
                 End If
@@ -827,8 +834,11 @@ Public Class frmZoneMap
         Dim ms As New MemoryStream(imageBytes, 0, imageBytes.Length)
         ' Write byte[] to memory stream
         ms.Write(imageBytes, 0, imageBytes.Length)
-        ' Convert memory stream to Image object
-        Dim image As Image = Image.FromStream(ms, True)
+        ' Convert memory stream to Image object; the image reads from the stream while it lives, so
+        ' a copy is taken before the stream is closed
+        Dim streamImage As Image = System.Drawing.Image.FromStream(ms, True)
+        Dim image As Image = New Bitmap(streamImage)
+        streamImage.Dispose()
 
         'Now we can close the memory stream
         ms.Close()
@@ -923,7 +933,9 @@ Public Class frmZoneMap
             p = Nothing
         End If
         g.Dispose()
+        Dim oldBg As Image = pnlMap.BackgroundImage
         pnlMap.BackgroundImage = bg
+        If oldBg IsNot Nothing Then oldBg.Dispose()
     End Sub
 
     Private Sub pnlMap_MouseClick(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles pnlMap.MouseClick
@@ -1447,6 +1459,7 @@ Public Class frmZoneMap
         For Each item As KeyValuePair(Of String, ZoneWidget2.ZoneWidget2) In Zones
             item.Value.pPositionCorrection()
         Next
+        frm.Dispose()
         pUpdateStatusMapSize()
         pDrawBackground()
     End Sub

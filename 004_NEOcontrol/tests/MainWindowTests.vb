@@ -107,6 +107,17 @@ Public Class MainWindowTests
         WaitFor(Function() Not Source(2).Mute, "source 2 unmuted")
         frm.frmSources.tsbSourceVolumeUp.PerformClick()
         WaitFor(Function() Source(2).Gain = -5, "source 2 one step up")
+
+        ' A selected source already at the limit (+10) is left out of the step; only the others are sent.
+        frm.nbSystem.SourceVolume(1, True) = 10
+        WaitFor(Function() CInt(src.Rows(0).Cells(frm.frmSources.GainSrc.Index).Value) = 10, "source 1 at +10 in the list", 30000)
+        Dim sent As UShort() = Nothing
+        AddHandler frm.frmSources.evSourcesVolume, Sub(ids, vols) sent = ids
+        src.ClearSelection()
+        src.Rows(1).Selected = True
+        src.Rows(0).Selected = True
+        frm.frmSources.tsbSourceVolumeUp.PerformClick()
+        Assert.Equal({2US}, sent)
     End Sub
 
     Private Sub StepZones(button As ToolStripButton)
@@ -127,6 +138,11 @@ Public Class MainWindowTests
         Assert.Equal(-10, CInt(Zone(1).Gain))
         StepZones(frm.btnZoneMainZnVolDown)
         WaitFor(Function() Zone(1).Gain = -11 AndAlso Zone(3).Gain = -20, "both zones one step down")
+        ' Another zone selected right after a step is stepped from its own gain.
+        frm.selectedZones = New UShort() {2}
+        StepZones(frm.btnZoneMainZnVolUp)
+        WaitFor(Function() Zone(2).Gain = -14, "zone 2 one step up")
+        frm.selectedZones = New UShort() {3, 1}
         frm.btnZoneMainMuteOn.PerformClick()
         WaitFor(Function() Zone(1).Mute AndAlso Zone(3).Mute, "zones muted")
         frm.btnZoneMainMuteOff.PerformClick()
@@ -136,6 +152,9 @@ Public Class MainWindowTests
     <Fact>
     Public Sub Layout_IsSavedOnExitAndRestoredOnStart_DefaultAndClearRebuildIt()
         WaitConnected()
+        ' Layout > Load, cancelled, leaves the window as it was, with its one monitor.
+        WithModals(Sub() frm.LoadToolStripMenuItem.PerformClick(), Sub(dialog) dialog.DialogResult = DialogResult.Cancel)
+        Assert.Equal(1, frm.pnlBottom.Controls.OfType(Of frmSystemMonitor).Count)
         frm.frmSources.Close()
         Assert.Null(frm.frmSources)
         frm.ExitToolStripMenuItem.PerformClick()

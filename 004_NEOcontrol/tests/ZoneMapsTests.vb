@@ -214,6 +214,12 @@ Public Class ZoneMapsTests
         Button("btnRemoveZones").PerformClick()
         Assert.Equal({"0003"}, map.Zones.Keys)
         Assert.Equal(0, map.SelectedZonesCount)
+
+        ' The added zones become the selection, and zone 3, selected before, is unmarked.
+        maps.pSelectZones({3US})
+        Main.frmMain.selectedZones = {2}
+        Button("btnAddZones").PerformClick()
+        Assert.Equal({2US}, Selected(map))
     End Sub
 
     <Fact>

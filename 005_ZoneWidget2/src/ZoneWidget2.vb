@@ -432,7 +432,7 @@ Partial Public Class ZoneWidget2
         info.AddValue("xPos", Me.Location.X, GetType(Integer))
         info.AddValue("yPos", Me.Location.Y, GetType(Integer))
         info.AddValue("mode", Me._Mode, GetType(Integer))
-        info.AddValue("zoom", Me._Zoom, GetType(Integer))
+        info.AddValue("zoom", Me._Zoom, GetType(Single))
     End Sub
 
     Public Sub New(ByVal info As System.Runtime.Serialization.SerializationInfo, ByVal context As System.Runtime.Serialization.StreamingContext)
@@ -744,8 +744,8 @@ Partial Public Class ZoneWidget2
                 Dim whitePen As New Pen(Brushes.LightGray, gainArcWidth)
                 Dim blackPen As New Pen(Brushes.Black, gainArcWidth + 1)
 
-                Dim gainMaxMinDiff As Integer = _GainMax - _GainMin
-                Dim gainValMinDif As Integer = _Gain - _GainMin
+                Dim gainMaxMinDiff As Integer = CInt(_GainMax) - _GainMin
+                Dim gainValMinDif As Integer = CInt(_Gain) - _GainMin
                 Dim arcGainTranslate As Single = 0
                 If _Mute Then
                     arcGainTranslate = 0
@@ -770,6 +770,7 @@ Partial Public Class ZoneWidget2
 
                 greenPen.Dispose()
                 whitePen.Dispose()
+                blackPen.Dispose()
                 If _Mute Then
                     ' The mute icon is inset two arc widths on every side so it stays clear of the
                     ' ring.
@@ -835,9 +836,10 @@ Partial Public Class ZoneWidget2
             If _Exist Then
                 #Region "Pintado de Num Entrada"
 
-                ' _Src must parse as a Byte (0 to 255). A blank value or "0" leaves the number
-                ' empty, so no text is drawn.
-                If (_Src.Trim <> String.Empty AndAlso Byte.Parse(_Src) > 0) Then
+                ' _Src must parse as a Byte (0 to 255). A blank value, "0" or any other text leaves
+                ' the number empty, so no text is drawn.
+                Dim srcNum As Byte
+                If (_Src.Trim <> String.Empty AndAlso Byte.TryParse(_Src, srcNum) AndAlso srcNum > 0) Then
                     pNombre = _Src
                 End If
 

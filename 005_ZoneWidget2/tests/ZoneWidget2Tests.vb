@@ -88,6 +88,16 @@ Public Class ZoneWidget2Tests
 
         w.ZoneSrcType = Widget.eSourceType.None
         Assert.Null(Part(w, "rectSrcIcon").BackgroundImage)
+
+        ' A range wider than 127 (-128..0) lights its lower half, and a source that is no number draws
+        ' no number.
+        w.ZoneMute = False
+        w.ZoneGainMin = -128
+        w.ZoneGain = -64
+        w.ZoneSrc = "CD"
+        b = Render(w)
+        Assert.True(IsBlue(b.GetPixel(dial(0).X, dial(0).Y)))
+        Assert.True(IsLightGrey(b.GetPixel(dial(1).X, dial(1).Y)))
     End Sub
 
     <Theory>
