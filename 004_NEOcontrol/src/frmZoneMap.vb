@@ -390,7 +390,7 @@ Public Class frmZoneMap
         Try
             Dim base64String As String = CStr(info.GetValue(MapSrlzParams.Image, GetType(String)))
             If base64String <> String.Empty Then
-                _img = New Bitmap(fiBase64ToImage(base64String))
+                _img = fiBase64ToImage(base64String)
             End If
         Catch ex As Exception
         End Try
