@@ -6,16 +6,9 @@ Imports Res = NEOcontrol.My.Resources.Resources
 ''' tests set to loopback (Program.Prepare).
 ''' </summary>
 Public Class DiscoverTests
-    Implements IDisposable
+    Inherits MainWindowTest
 
-    Private ReadOnly device As DeviceStandIn
-    Private ReadOnly frm As MainForm
     Private discover As frmDiscover
-
-    Public Sub New()
-        device = New DeviceStandIn
-        frm = Program.StartMainForm()
-    End Sub
 
     ''' <summary>Opens the window on the connected main window and waits for its search.</summary>
     Private Sub OpenDiscover()
@@ -23,12 +16,6 @@ Public Class DiscoverTests
         frm.DeviceDiscoverToolStripMenuItem.PerformClick()
         discover = frm.frmDiscover
         WaitFor(Function() discover.dgvDevices.RowCount = 1, "the discovered device")
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        If Not frm.IsDisposed Then frm.Close()
-        frm.Dispose()
-        device.Dispose()
     End Sub
 
     Private ReadOnly Property DeviceObject As Object

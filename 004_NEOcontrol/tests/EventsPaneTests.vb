@@ -4,21 +4,7 @@
 ''' U01 (text "EVAC ALL", event 1) and U02 (bytes 02 43 48 03, event 2).
 ''' </summary>
 Public Class EventsPaneTests
-    Implements IDisposable
-
-    Private ReadOnly device As DeviceStandIn
-    Private ReadOnly frm As MainForm
-
-    Public Sub New()
-        device = New DeviceStandIn
-        frm = Program.StartMainForm()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        If Not frm.IsDisposed Then frm.Close()
-        frm.Dispose()
-        device.Dispose()
-    End Sub
+    Inherits MainWindowTest
 
     Private Sub WaitTriggers()
         WaitFor(Function() frm.frmEvents.dgvUdpTriggers.RowCount = 2, "the trigger list")

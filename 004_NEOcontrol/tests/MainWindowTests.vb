@@ -5,21 +5,7 @@ Imports WeifenLuo.WinFormsUI.Docking
 ''' The main window's jobs, each from a fresh start of the window against a fresh device stand-in.
 ''' </summary>
 Public Class MainWindowTests
-    Implements IDisposable
-
-    Private ReadOnly device As DeviceStandIn
-    Private ReadOnly frm As MainForm
-
-    Public Sub New()
-        device = New DeviceStandIn
-        frm = Program.StartMainForm()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        If Not frm.IsDisposed Then frm.Close()
-        frm.Dispose()
-        device.Dispose()
-    End Sub
+    Inherits MainWindowTest
 
     Private Sub WaitConnected()
         WaitFor(Function() frm.Text = "NEOcontrol - Not licensed - Main building" AndAlso frm.frmSources.dgvSources.RowCount > 0, "the link")

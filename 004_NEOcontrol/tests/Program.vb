@@ -98,6 +98,26 @@ Friend Module Program
 
 End Module
 
+''' <summary>A test on the main window: a fresh device stand-in and window for each test, closed after it.</summary>
+Public MustInherit Class MainWindowTest
+    Implements IDisposable
+
+    Friend ReadOnly device As DeviceStandIn
+    Friend ReadOnly frm As MainForm
+
+    Protected Sub New()
+        device = New DeviceStandIn
+        frm = Program.StartMainForm()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If Not frm.IsDisposed Then frm.Close()
+        frm.Dispose()
+        device.Dispose()
+    End Sub
+
+End Class
+
 ''' <summary>The device stand-in (stubs/NEOdevice) on 127.0.0.1:60000, fresh from its data file.</summary>
 Friend NotInheritable Class DeviceStandIn
     Implements IDisposable

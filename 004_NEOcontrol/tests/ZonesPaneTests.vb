@@ -6,21 +6,7 @@ Imports MELDAREL.Device.VASbridge.VASbridge
 ''' a fresh device stand-in; the last two tests drive the pane alone with zones of their own.
 ''' </summary>
 Public Class ZonesPaneTests
-    Implements IDisposable
-
-    Private ReadOnly device As DeviceStandIn
-    Private ReadOnly frm As MainForm
-
-    Public Sub New()
-        device = New DeviceStandIn
-        frm = Program.StartMainForm()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        If Not frm.IsDisposed Then frm.Close()
-        frm.Dispose()
-        device.Dispose()
-    End Sub
+    Inherits MainWindowTest
 
     Private Function Cell(zoneId As Integer, column As DataGridViewColumn) As Object
         Return frm.frmZones.dgvZones.Rows(zoneId - 1).Cells(column.Index).Value
