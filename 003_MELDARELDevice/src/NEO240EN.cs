@@ -200,7 +200,7 @@ namespace MELDAREL.Device
         /// Total delay budget is the per-block limit times the number of blocks: 6 × 24 = 144 ms,
         /// which at 48000 Hz is 6912 samples (1152 samples per block).
         /// </summary>
-        public const int ADAU_MAX_TOTAL_DELAY_MS = 6 * 24;
+        public const int ADAU_MAX_TOTAL_DELAY_MS = ADAU_NUM_BLOCKS_DELAYS * ADAU_MAX_BLOCK_DELAY_MS;
         // modbus
         public const int  MODBUS_TCP_DEFAULT_PORT = 502;
         public const int  MODBUS_DEFAULT_LINK_TIMEOUT_SEG = 120;
