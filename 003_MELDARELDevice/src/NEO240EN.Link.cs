@@ -70,8 +70,8 @@ namespace MELDAREL.Device
 
         public event data_On_DateEventHandler data_On_Date
         {
-            add { data_On_DateEvent = (data_On_DateEventHandler)Delegate.Combine(data_On_DateEvent, value); }
-            remove { data_On_DateEvent = (data_On_DateEventHandler)Delegate.Remove(data_On_DateEvent, value); }
+            add { data_On_DateEvent += value; }
+            remove { data_On_DateEvent -= value; }
         }
 
         public string NEOLDAWorkingPath
