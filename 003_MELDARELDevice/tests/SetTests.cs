@@ -19,7 +19,7 @@ namespace MELDAREL.Device.Tests
         {
             using (NEO240EN neo = device.Connect())
             {
-                Assert.Equal(NEO_RESULT.OK, neo.foSetZoneVolume(1, (sbyte)-20, false)["state"]);
+                Assert.Equal(NEO_RESULT.OK, neo.foSetZoneVolume(1, -20, false)["state"]);
                 Assert.Equal(NEO_RESULT.OK, neo.foSetZoneVolume(new ushort[] { 2, 3 }, new sbyte[] { -30, -31 }, false)["state"]);
                 Assert.Equal(NEO_RESULT.OK, neo.foSetZoneRoute(3, 2, false)["state"]);
                 Assert.Equal(NEO_RESULT.OK, neo.foSetZoneMultiRoute(new ushort[] { 4, 5 }, new byte[] { 1, 11 }, false)["state"]);
@@ -43,11 +43,11 @@ namespace MELDAREL.Device.Tests
         {
             using (NEO240EN neo = device.Connect())
             {
-                Assert.Equal(NEO_RESULT.WRONG_PARAMETERS, neo.foSetZoneVolume(99, (sbyte)-10, true)["state"]);
-                Assert.Equal(NEO_RESULT.OK, neo.foSetZoneVolume(99, (sbyte)-10, false)["state"]);
+                Assert.Equal(NEO_RESULT.WRONG_PARAMETERS, neo.foSetZoneVolume(99, -10, true)["state"]);
+                Assert.Equal(NEO_RESULT.OK, neo.foSetZoneVolume(99, -10, false)["state"]);
                 Assert.Equal(NEO_RESULT.WRONG_PARAMETERS, neo.foSetZoneMultiRoute(new ushort[] { 8, 99 }, new byte[] { 1, 1 }, true)["state"]);
                 Assert.Equal(NEO_RESULT.WRONG_PARAMETERS, neo.foSetSourceMute(50, true, true)["state"]);
-                Assert.Equal(NEO_RESULT.OK, neo.foSetZoneVolume(8, (sbyte)-24, true)["state"]);
+                Assert.Equal(NEO_RESULT.OK, neo.foSetZoneVolume(8, -24, true)["state"]);
                 Assert.True(DeviceFixture.WaitFor(() => neo.NeoConfig.zm.zones[7].gain == -24));
                 Assert.Equal(2, neo.NeoConfig.zm.zones[7].source); // the refused route left zone 8 alone
             }
