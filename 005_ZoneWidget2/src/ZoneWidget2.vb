@@ -609,7 +609,7 @@ Partial Public Class ZoneWidget2
             Me.rectBackBorder.BorderColor = DEFAULT_BORDER_COLOR
             Me.rectName.BackColor = Color.Transparent
         End If
-        Me._rectBackBorder.Visible = True
+        Me.rectBackBorder.Visible = True
 
         Me.rectSrcIcon.BackgroundImage = Nothing
 
