@@ -68,7 +68,7 @@ Partial Public Class ZoneWidget2
     ''' API does. With the 250-degree sweep it ends at 395, which is 35 degrees, leaving a
     ''' 110-degree gap at the bottom.
     ''' </summary>
-    Private Const cARD_GAIN_START As Single = 145
+    Private Const cARC_GAIN_START As Single = 145
     Private Const cARC_GAIN_MAX As Single = 250
     Private Const cARC_GAIN_WIDTH As Integer = 4
 
@@ -765,8 +765,8 @@ Partial Public Class ZoneWidget2
                 e.Graphics.FillEllipse(Brushes.White, Me.rectGain.Location.X + gainArcWidth, Me.rectGain.Location.Y + gainArcWidth, Me.rectGain.Width - gainArcWidth - gainArcWidth, Me.rectGain.Height - gainArcWidth - gainArcWidth)
                 ' The grey part starts where the blue part ends and covers the rest, so the two
                 ' arcs together always span exactly cARC_GAIN_MAX.
-                e.Graphics.DrawArc(whitePen, myRectanglef, cARD_GAIN_START + arcGainTranslate, cARC_GAIN_MAX - arcGainTranslate) 'Fondo gris
-                e.Graphics.DrawArc(greenPen, myRectanglef, cARD_GAIN_START, arcGainTranslate)
+                e.Graphics.DrawArc(whitePen, myRectanglef, cARC_GAIN_START + arcGainTranslate, cARC_GAIN_MAX - arcGainTranslate) 'Fondo gris
+                e.Graphics.DrawArc(greenPen, myRectanglef, cARC_GAIN_START, arcGainTranslate)
 
                 greenPen.Dispose()
                 whitePen.Dispose()
