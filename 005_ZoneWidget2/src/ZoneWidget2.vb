@@ -738,11 +738,10 @@ Partial Public Class ZoneWidget2
                 ' The ellipse is inset by half the pen width so the stroke stays inside the oval
                 ' shape. Coordinates are in container space, which is why the shape's Location is
                 ' added.
-                Dim myRectanglef As Rectangle = New Rectangle((Me.rectGain.Location.X + arcBorderTranslate), (Me.rectGain.Location.Y + arcBorderTranslate), Me.rectGain.Width - gainArcWidth, Me.rectGain.Height - gainArcWidth)
+                Dim arcRect As Rectangle = New Rectangle((Me.rectGain.Location.X + arcBorderTranslate), (Me.rectGain.Location.Y + arcBorderTranslate), Me.rectGain.Width - gainArcWidth, Me.rectGain.Height - gainArcWidth)
 
-                Dim greenPen As New Pen(Brushes.Blue, gainArcWidth)
-                Dim whitePen As New Pen(Brushes.LightGray, gainArcWidth)
-                Dim blackPen As New Pen(Brushes.Black, gainArcWidth + 1)
+                Dim bluePen As New Pen(Brushes.Blue, gainArcWidth)
+                Dim greyPen As New Pen(Brushes.LightGray, gainArcWidth)
 
                 Dim gainMaxMinDiff As Integer = CInt(_GainMax) - _GainMin
                 Dim gainValMinDif As Integer = CInt(_Gain) - _GainMin
@@ -765,12 +764,11 @@ Partial Public Class ZoneWidget2
                 e.Graphics.FillEllipse(Brushes.White, Me.rectGain.Location.X + gainArcWidth, Me.rectGain.Location.Y + gainArcWidth, Me.rectGain.Width - gainArcWidth - gainArcWidth, Me.rectGain.Height - gainArcWidth - gainArcWidth)
                 ' The grey part starts where the blue part ends and covers the rest, so the two
                 ' arcs together always span exactly cARC_GAIN_MAX.
-                e.Graphics.DrawArc(whitePen, myRectanglef, cARC_GAIN_START + arcGainTranslate, cARC_GAIN_MAX - arcGainTranslate) 'Fondo gris
-                e.Graphics.DrawArc(greenPen, myRectanglef, cARC_GAIN_START, arcGainTranslate)
+                e.Graphics.DrawArc(greyPen, arcRect, cARC_GAIN_START + arcGainTranslate, cARC_GAIN_MAX - arcGainTranslate) 'Fondo gris
+                e.Graphics.DrawArc(bluePen, arcRect, cARC_GAIN_START, arcGainTranslate)
 
-                greenPen.Dispose()
-                whitePen.Dispose()
-                blackPen.Dispose()
+                bluePen.Dispose()
+                greyPen.Dispose()
                 If _Mute Then
                     ' The mute icon is inset two arc widths on every side so it stays clear of the
                     ' ring.
