@@ -87,7 +87,7 @@ Partial Public Class ZoneWidget2
     Private _SrcName As String = String.Empty
     Private _Gain As SByte = -100
     Private _Mode As eZoneWidgetMode = eZoneWidgetMode.MAX
-    Private _Zoom As Single = 1
+    Private _Zoom As Single = SIZE_NORMAL
     Private _Selected As Boolean = False
     Private _configMode As Boolean = False
     Private _vum As SByte = -100
@@ -467,7 +467,7 @@ Partial Public Class ZoneWidget2
             ' size.
             _Zoom = DirectCast(info.GetValue("zoom", GetType(Single)), Single)
         Catch ex As Exception
-            _Zoom = 1
+            _Zoom = SIZE_NORMAL
         End Try
 
         pSetZoom(_Zoom)
@@ -729,11 +729,11 @@ Partial Public Class ZoneWidget2
         ElseIf sender.Equals(Me.rectGain) Then
             ' The dial is skipped for a missing zone, and when min and max both sit at the SByte
             ' floor of -128.
-            If _Exist AndAlso Not ((_GainMax = _GainMin) And (_GainMax <= -128)) Then
+            If _Exist AndAlso Not ((_GainMax = _GainMin) And (_GainMax <= SByte.MinValue)) Then
                 #Region "Pintado de Trafo Ganancia"
-                Dim gainArcWidth As Single = 4 * _Zoom
+                Dim gainArcWidth As Single = cARC_GAIN_WIDTH * _Zoom
                 'Gain Outer 
-                Dim arcBorderTranslate As Single = 4 * _Zoom / 2
+                Dim arcBorderTranslate As Single = cARC_GAIN_WIDTH * _Zoom / 2
 
                 ' The ellipse is inset by half the pen width so the stroke stays inside the oval
                 ' shape. Coordinates are in container space, which is why the shape's Location is
