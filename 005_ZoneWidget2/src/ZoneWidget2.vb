@@ -459,8 +459,7 @@ Partial Public Class ZoneWidget2
         pSaveDefaultMeasures()
 
         Me.ZoneId = CType(info.GetValue("zoneId", GetType(String)), String)
-        Dim xPos As Point = New Point(DirectCast(info.GetValue("xPos", GetType(Integer)), Integer), DirectCast(info.GetValue("yPos", GetType(Integer)), Integer))
-        Me.Location = xPos
+        Me.Location = New Point(DirectCast(info.GetValue("xPos", GetType(Integer)), Integer), DirectCast(info.GetValue("yPos", GetType(Integer)), Integer))
         Me.WidgetMode = CType(DirectCast(info.GetValue("mode", GetType(Single)), Single), eZoneWidgetMode)
         Try
             ' Saved data with no "zoom" entry makes GetValue throw; such data falls back to normal
@@ -657,8 +656,7 @@ Partial Public Class ZoneWidget2
         End If
 
         If fixed Then
-            Dim newPoint As New Point(fixX, fixY)
-            Me.Location = newPoint
+            Me.Location = New Point(fixX, fixY)
         End If
 
     End Sub
