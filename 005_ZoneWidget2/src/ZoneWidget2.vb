@@ -904,9 +904,9 @@ Partial Public Class ZoneWidget2
         Me._DefaultLocations = New Generic.Dictionary(Of String, Object)
         ' Saves sizes and locations by shape name, so it must run after InitializeComponent and
         ' before any zoom. A duplicate shape name would make Add throw.
-        For Each j In Me.ShapeContainer1.Shapes
-            _DefaultSizes.Add(j.name, j.size)
-            _DefaultLocations.Add(j.name, j.location)
+        For Each shape In Me.ShapeContainer1.Shapes
+            _DefaultSizes.Add(shape.name, shape.size)
+            _DefaultLocations.Add(shape.name, shape.location)
         Next
     End Sub
 
@@ -920,16 +920,16 @@ Partial Public Class ZoneWidget2
             ' ones, so repeated zooms do not compound.
             Me.Size = New Point(_DefaultSizeMain.X * z, _DefaultSizeMain.Y * z)
 
-            For Each k In _DefaultLocations
+            For Each savedLocation In _DefaultLocations
 
-                Dim shapeIdx As Integer = Me.ShapeContainer1.Shapes.IndexOfKey(k.Key)
+                Dim shapeIdx As Integer = Me.ShapeContainer1.Shapes.IndexOfKey(savedLocation.Key)
                 If shapeIdx >= 0 Then
 
-                    Dim s = _DefaultSizes(k.Key)
+                    Dim savedSize = _DefaultSizes(savedLocation.Key)
                     ' Sizes round up and locations round down. At zoom 0.75 a size of 30 becomes
                     ' 23, and a location of 15 becomes 11.
-                    Me.ShapeContainer1.Shapes(shapeIdx).size = New Point(Math.Ceiling(s.width * z), Math.Ceiling(s.height * z))
-                    Me.ShapeContainer1.Shapes(shapeIdx).location = New Point(Math.Floor(k.Value.X * z), Math.Floor(k.Value.Y * z))
+                    Me.ShapeContainer1.Shapes(shapeIdx).size = New Point(Math.Ceiling(savedSize.width * z), Math.Ceiling(savedSize.height * z))
+                    Me.ShapeContainer1.Shapes(shapeIdx).location = New Point(Math.Floor(savedLocation.Value.X * z), Math.Floor(savedLocation.Value.Y * z))
 
                 End If
 
