@@ -665,7 +665,7 @@ Partial Public Class ZoneWidget2
     ''' One handler serves several shapes, and sender decides which part is drawn. Shapes paint in
     ''' container coordinates.
     ''' </summary>
-    Private Sub ZoneWidget2_Paint(sender As Object, e As System.Windows.Forms.PaintEventArgs) Handles rectBorder.Paint, rectName.Paint, rectSrcId.Paint, rectSrc.Paint, rectGain.Paint, rectSrcIcon.Paint, rectSrcId.Paint
+    Private Sub Shapes_Paint(sender As Object, e As System.Windows.Forms.PaintEventArgs) Handles rectBorder.Paint, rectName.Paint, rectSrcId.Paint, rectSrc.Paint, rectGain.Paint, rectSrcIcon.Paint, rectSrcId.Paint
         Me.SuspendLayout()
 
         e.Graphics.SmoothingMode = SmoothingMode.HighQuality
@@ -889,7 +889,7 @@ Partial Public Class ZoneWidget2
         Me.ResumeLayout()
     End Sub
 
-    Private Sub ZoneWidget2_Paint1(sender As Object, e As PaintEventArgs) Handles MyBase.Paint
+    Private Sub ZoneWidget2_Paint(sender As Object, e As PaintEventArgs) Handles MyBase.Paint
         e.Graphics.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
     End Sub
 
