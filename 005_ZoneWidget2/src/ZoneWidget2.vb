@@ -674,7 +674,7 @@ Partial Public Class ZoneWidget2
 
         Dim fontSize As Single = cFONT_SIZE_DEFAULT
         Dim fontBrush As SolidBrush = Nothing
-        Dim pNombre As String = String.Empty
+        Dim labelText As String = String.Empty
         Dim strFormat As New StringFormat
         Dim hAlign As StringAlignment = StringAlignment.Center
         Dim vAlign As StringAlignment = StringAlignment.Center
@@ -772,7 +772,7 @@ Partial Public Class ZoneWidget2
                     ' ring.
                     e.Graphics.DrawImage(My.Resources.ico_zone_mute, Me.rectGain.Location.X + gainArcWidth + gainArcWidth, Me.rectGain.Location.Y + gainArcWidth + gainArcWidth, Me.rectGain.Width - gainArcWidth - gainArcWidth - gainArcWidth - gainArcWidth, Me.rectGain.Height - gainArcWidth - gainArcWidth - gainArcWidth - gainArcWidth)
                 Else
-                    pNombre = String.Format("{0}", _Gain)
+                    labelText = String.Format("{0}", _Gain)
                     fontBrush = New SolidBrush(Color.Black)
                     ' Smaller than the other labels because the gain number must fit inside the
                     ' dial; it is still multiplied by the zoom.
@@ -790,9 +790,9 @@ Partial Public Class ZoneWidget2
                 ' A blank or whitespace-only name falls back to the id with at least two digits:
                 ' id 7 shows "#07".
                 If _Name.Trim <> String.Empty Then
-                    pNombre = String.Format("{0}", _Name)
+                    labelText = String.Format("{0}", _Name)
                 Else
-                    pNombre = String.Format("#{0:D2}", _ZoneId)
+                    labelText = String.Format("#{0:D2}", _ZoneId)
                 End If
 
                 If _DIS Then
@@ -802,11 +802,11 @@ Partial Public Class ZoneWidget2
                 End If
                 ' Shorter labels get larger text: up to 5 characters use 13, up to 10 use 9, up to
                 ' 20 use 8, and longer ones use 7. Each size is then multiplied by the zoom.
-                If pNombre.Length <= 5 Then
+                If labelText.Length <= 5 Then
                     fontSize = cFONT_SIZE_ID_BIG
-                ElseIf pNombre.Length <= 10 Then
+                ElseIf labelText.Length <= 10 Then
                     fontSize = cFONT_SIZE_DEFAULT
-                ElseIf pNombre.Length <= 20 Then
+                ElseIf labelText.Length <= 20 Then
                     fontSize = 8
                 Else
                     fontSize = 7
@@ -819,7 +819,7 @@ Partial Public Class ZoneWidget2
 
                 #Region "Pintado de Cabecera Nombre y Selección"
 
-                pNombre = String.Format("#{0:D2}", _ZoneId)
+                labelText = String.Format("#{0:D2}", _ZoneId)
 
                 fontBrush = New SolidBrush(Color.Black)
                 fontSize = 10
@@ -836,7 +836,7 @@ Partial Public Class ZoneWidget2
                 ' the number empty, so no text is drawn.
                 Dim srcNum As Byte
                 If (_Src.Trim <> String.Empty AndAlso Byte.TryParse(_Src, srcNum) AndAlso srcNum > 0) Then
-                    pNombre = _Src
+                    labelText = _Src
                 End If
 
                 fontBrush = New SolidBrush(Color.Black)
@@ -850,7 +850,7 @@ Partial Public Class ZoneWidget2
 
         Dim usrFont As Font = Nothing
 
-        If pNombre <> String.Empty Then
+        If labelText <> String.Empty Then
 
             ' The text box is widened by 3, moved down 1 and shrunk by 1 on every side. For the
             ' gain it gets 5 extra on each side so numbers such as "-100" fit.
@@ -870,14 +870,14 @@ Partial Public Class ZoneWidget2
             strFormat.Alignment = hAlign
             strFormat.LineAlignment = vAlign
             e.Graphics.TextRenderingHint = Drawing.Text.TextRenderingHint.AntiAlias
-            e.Graphics.DrawString(pNombre, usrFont, fontBrush, stringRect, strFormat)
+            e.Graphics.DrawString(labelText, usrFont, fontBrush, stringRect, strFormat)
         End If
 
         If strFormat IsNot Nothing Then
             strFormat.Dispose()
             strFormat = Nothing
         End If
-        pNombre = Nothing
+        labelText = Nothing
         If fontBrush IsNot Nothing Then
             fontBrush.Dispose()
             fontBrush = Nothing
