@@ -499,7 +499,7 @@ Partial Public Class VASbridge
     ''' call returns OK and leaves vum at -100.
     ''' </summary>
     Public Function fGetZoneVumeter(id As UInt16, ByRef vum As SByte) As ERR_CODES
-        Dim err As ERR_CODES = CType(ERR_CODES.OK, ERR_CODES)
+        Dim err As ERR_CODES = ERR_CODES.OK
         vum = -100
 
         Dim tmp_res As New Collection
@@ -546,7 +546,7 @@ Err_section:
     ''' give ERR.
     ''' </summary>
     Public Function fSetZonesRoute(znIds() As UInt16, srcId As Byte, Optional wait As Boolean = False) As ERR_CODES
-        Dim err As ERR_CODES = CType(ERR_CODES.ERR, ERR_CODES)
+        Dim err As ERR_CODES = ERR_CODES.ERR
         If (znIds IsNot Nothing) AndAlso (znIds.Length <> 0) Then
 
             'Build source array
@@ -561,7 +561,7 @@ Err_section:
             'Call a route multi zones command with "wait" parameter
             Try
                 If NEOref.foSetZoneMultiRoute(znIds, srcIds, wait)("state") = NEO240EN.NEO_RESULT.OK Then
-                    err = CType(ERR_CODES.OK, ERR_CODES)
+                    err = ERR_CODES.OK
                 End If
             Catch ex As Exception
                 err = ERR_CODES.ERR
@@ -576,7 +576,7 @@ Err_section:
     ''' sending.
     ''' </summary>
     Public Function fSetZonesVolume(zIds As UInt16(), zVolume As SByte, Optional wait As Boolean = False) As ERR_CODES
-        Dim err As ERR_CODES = CType(ERR_CODES.ERR, ERR_CODES)
+        Dim err As ERR_CODES = ERR_CODES.ERR
 
         Try
             If zIds Is Nothing Then Exit Try
@@ -591,7 +591,7 @@ Err_section:
             Next
 
             If NEOref.foSetZoneVolume(zIds, znVols, wait)("state") = NEO240EN.NEO_RESULT.OK Then
-                err = CType(ERR_CODES.OK, ERR_CODES)
+                err = ERR_CODES.OK
             End If
 
         Catch ex As Exception
@@ -602,7 +602,7 @@ Err_section:
     End Function
 
     Public Function fSetZonesVolume(zIds As UInt16(), zVolumes As SByte(), Optional wait As Boolean = False) As ERR_CODES
-        Dim err As ERR_CODES = CType(ERR_CODES.ERR, ERR_CODES)
+        Dim err As ERR_CODES = ERR_CODES.ERR
 
         Try
             If zIds Is Nothing Then Exit Try
@@ -623,7 +623,7 @@ Err_section:
             Next
 
             If NEOref.foSetZoneVolume(zIds, zVolumes, wait)("state") = NEO240EN.NEO_RESULT.OK Then
-                err = CType(ERR_CODES.OK, ERR_CODES)
+                err = ERR_CODES.OK
             End If
 
         Catch ex As Exception
@@ -634,7 +634,7 @@ Err_section:
     End Function
 
     Public Function fGetSourceVumeter(id As UInt16, ByRef vum As SByte) As ERR_CODES
-        Dim err As ERR_CODES = CType(ERR_CODES.OK, ERR_CODES)
+        Dim err As ERR_CODES = ERR_CODES.OK
         vum = -100
 
         Dim tmp_res As New Collection
@@ -678,7 +678,7 @@ Err_section:
     ''' ERR here.
     ''' </summary>
     Public Function fSetSourcesVolume(sIds() As UInt16, sVolume As SByte, Optional wait As Boolean = False) As ERR_CODES
-        Dim err As ERR_CODES = CType(ERR_CODES.ERR, ERR_CODES)
+        Dim err As ERR_CODES = ERR_CODES.ERR
         Try
             If sIds Is Nothing Then Exit Try
             If sIds.Length = 0 Then Exit Try
@@ -707,7 +707,7 @@ Err_section:
     ''' still sent, and a thrown call is skipped without changing err.
     ''' </summary>
     Public Function fSetSourcesVolume(sIds() As UInt16, sVolumes() As SByte, Optional wait As Boolean = False) As ERR_CODES
-        Dim err As ERR_CODES = CType(ERR_CODES.OK, ERR_CODES)
+        Dim err As ERR_CODES = ERR_CODES.OK
 
         Try
             If sIds Is Nothing Then Exit Try
@@ -718,7 +718,7 @@ Err_section:
             'Set volume
             For i As Integer = 0 To sIds.Length - 1
                 Try
-                    If NEOref.foSetSourceVolume(sIds(i), sVolumes(i), wait)("state") <> NEO240EN.NEO_RESULT.OK Then err = CType(ERR_CODES.ERR, ERR_CODES)
+                    If NEOref.foSetSourceVolume(sIds(i), sVolumes(i), wait)("state") <> NEO240EN.NEO_RESULT.OK Then err = ERR_CODES.ERR
                 Catch ex As Exception
                 End Try
 
