@@ -502,8 +502,6 @@ Partial Public Class VASbridge
         Dim err As ERR_CODES = ERR_CODES.OK
         vum = -100
 
-        Dim tmp_res As New Collection
-
         ' Any runtime error jumps to Err_section, which returns ERR with vum at -100.
         On Error GoTo Err_section
 
@@ -636,8 +634,6 @@ Err_section:
     Public Function fGetSourceVumeter(id As UInt16, ByRef vum As SByte) As ERR_CODES
         Dim err As ERR_CODES = ERR_CODES.OK
         vum = -100
-
-        Dim tmp_res As New Collection
 
         On Error GoTo Err_section
 
