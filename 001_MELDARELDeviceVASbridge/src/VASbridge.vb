@@ -410,8 +410,7 @@ Partial Public Class VASbridge
                 If err = ERR_CODES.OK Then
                     _ip = ip
 
-                    ' Sync is first switched off as a whole, then enabled again group by
-                    ' group, including two groups given by raw value.
+                    ' Sync is first switched off as a whole, then enabled again group by group.
                     NEOref.SetParameterSyncEnable(NEO240EN.NEO_DATA_VERSIONS.ALL_PARS__VALUE, False)
                     NEOref.SetParameterSyncEnable(NEO240EN.NEO_DATA_VERSIONS.ZONES_MANAGER__VALUE, True)
                     NEOref.SetParameterSyncEnable(NEO240EN.NEO_DATA_VERSIONS.EVENT_MANAGER_COMMANDS__VALUE, True)
@@ -422,8 +421,8 @@ Partial Public Class VASbridge
                     NEOref.SetParameterSyncEnable(NEO240EN.NEO_DATA_VERSIONS.ZONES_ROUTING__VALUE, True)
                     NEOref.SetParameterSyncEnable(NEO240EN.NEO_DATA_VERSIONS.MESSAGE_MIXES_ACTIVE__VALUE, True)
                     NEOref.SetParameterSyncEnable(NEO240EN.NEO_DATA_VERSIONS.ACSI_MODE__VALUE, True)
-                    NEOref.SetParameterSyncEnable(CType(34, NEO240EN.NEO_DATA_VERSIONS), True)
-                    NEOref.SetParameterSyncEnable(CType(18, NEO240EN.NEO_DATA_VERSIONS), True)
+                    NEOref.SetParameterSyncEnable(NEO240EN.NEO_DATA_VERSIONS.SOURCES_STATUS__VALUE, True)
+                    NEOref.SetParameterSyncEnable(NEO240EN.NEO_DATA_VERSIONS.SYSTEM_STATUS__VALUE, True)
 
                     NEOref.pSetOnline(False, 0, 0, 140)
                     NEOref.startVumetersRead(False)
