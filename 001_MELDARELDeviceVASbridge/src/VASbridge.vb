@@ -475,15 +475,15 @@ Partial Public Class VASbridge
     ''' or the call throws. It is Shared, so no connection is needed.
     ''' </summary>
     Public Shared Function fGetModelCode(fwVer As String) As Byte
-        Dim retVal As Integer = &HFF
+        Dim retVal As Integer = DEVICE_MODEL_CODES.UNKNOWN
 
         Try
             Dim tmpRes As Collection = NEO240EN.foGetNeoModelCodeFromApVer(fwVer, retVal)
             If tmpRes("state") <> NEO240EN.NEO_RESULT.OK Then
-                retVal = &HFF
+                retVal = DEVICE_MODEL_CODES.UNKNOWN
             End If
         Catch ex As Exception
-            retVal = &HFF
+            retVal = DEVICE_MODEL_CODES.UNKNOWN
         End Try
 
         Return retVal
