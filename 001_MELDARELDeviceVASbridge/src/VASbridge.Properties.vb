@@ -460,8 +460,8 @@ Partial Public Class VASbridge
 
             ' Ids below 9 are local sources at index id - 1. Ids 9 up to 100 are CobraNet
             ' sources at index id - 9; for example, id 12 reads sources_cn(3) and needs a
-            ' Length of at least 4. Ids of 101 and above throw. The bound is &H65, not
-            ' COBRANET_LAST_SOURCE (64).
+            ' Length of at least 4. Ids of 101 and above throw. The bound is
+            ' ZONE_MANAGER_FIRST_SOURCE_HIDDEN (101), not COBRANET_LAST_SOURCE (64).
             If srcId < COBRANET_FIRST_SOURCE Then
                 If NEOref.NeoConfig.zm.sources Is Nothing Then
                     Throw New VASbridgeException(My.Resources.ExTxtNoSources)
@@ -473,7 +473,7 @@ Partial Public Class VASbridge
 
                 value = NEOref.NeoConfig.zm.sources(srcId - 1).gain
 
-            ElseIf srcId < &H65 Then
+            ElseIf srcId < NEO240EN.ZONE_MANAGER_FIRST_SOURCE_HIDDEN Then
                 If NEOref.NeoConfig.zm.sources_cn Is Nothing Then
                     Throw New VASbridgeException(My.Resources.ExTxtNoCobranetSources)
                 End If
@@ -506,7 +506,7 @@ Partial Public Class VASbridge
                 If tmpRes("state") <> NEO240EN.NEO_RESULT.OK Then
                     Throw New VASbridgeException(tmpRes("state").ToString)
                 End If
-            ElseIf srcId < &H65 Then
+            ElseIf srcId < NEO240EN.ZONE_MANAGER_FIRST_SOURCE_HIDDEN Then
                 If NEOref.NeoConfig.zm.sources_cn Is Nothing Then
                     Throw New VASbridgeException(My.Resources.ExTxtNoCobranetSources)
                 End If
@@ -543,7 +543,7 @@ Partial Public Class VASbridge
 
                 value = NEOref.NeoConfig.zm.sources(srcId - 1).mute
 
-            ElseIf srcId < &H65 Then
+            ElseIf srcId < NEO240EN.ZONE_MANAGER_FIRST_SOURCE_HIDDEN Then
                 If NEOref.NeoConfig.zm.sources_cn Is Nothing Then
                     Throw New VASbridgeException(My.Resources.ExTxtNoCobranetSources)
                 End If
@@ -573,7 +573,7 @@ Partial Public Class VASbridge
                 If tmpRes("state") <> NEO240EN.NEO_RESULT.OK Then
                     Throw New VASbridgeException(tmpRes("state").ToString)
                 End If
-            ElseIf srcId < &H65 Then
+            ElseIf srcId < NEO240EN.ZONE_MANAGER_FIRST_SOURCE_HIDDEN Then
                 If NEOref.NeoConfig.zm.sources_cn Is Nothing Then
                     Throw New VASbridgeException(My.Resources.ExTxtNoCobranetSources)
                 End If
