@@ -333,8 +333,8 @@ Partial Public Class VASbridge
     ''' successful fConnect.
     ''' </summary>
     Public Sub New()
-        zoneMaxVols = New SByte(1023) {}
-        zoneMinVols = New SByte(1023) {}
+        zoneMaxVols = New SByte(NEO240EN.ZM_MAX_ZONES_COUNT - 1) {}
+        zoneMinVols = New SByte(NEO240EN.ZM_MAX_ZONES_COUNT - 1) {}
         tmrZoneSetVolLimits = New Timers.Timer
         tmrZoneSetVolLimits.Interval = TIMER_ZONE_LIMITS
         tmrZoneSetVolLimits.AutoReset = True
