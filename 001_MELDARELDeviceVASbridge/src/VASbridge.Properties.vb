@@ -208,7 +208,7 @@ Partial Public Class VASbridge
                         Select Case tmpSrc
                             Case 0
                                 srcType = Zone.eSourceType.None
-                            Case 1 To 4, Is >= 9
+                            Case 1 To 4, Is >= COBRANET_FIRST_SOURCE
                                 srcType = Zone.eSourceType.BGM
                             Case 5
                                 If NEOref.NeoConfig.systemStatus.ACSI_Mode Then
