@@ -3,9 +3,6 @@ Imports NEO240_DLL
 Partial Public Class VASbridge
 
 #Disable Warning BC42016 ' Conversion from 'String' to 'SByte' is not supported.
-#Disable Warning BC42016 ' Conversion from 'String' to 'SByte' is not supported.
-#Disable Warning BC42016 ' Conversion from 'String' to 'SByte' is not supported.
-#Disable Warning BC42016 ' Conversion from 'String' to 'SByte' is not supported.
 
 
 

@@ -792,9 +792,6 @@ Err_section:
     Private Function fParseNEOerror(neo_error As Collection) As ERR_CODES
         Dim err As ERR_CODES = ERR_CODES.OK
 #Disable Warning BC42016 ' Conversion from 'String' to 'SByte' is not supported.
-#Disable Warning BC42016 ' Conversion from 'String' to 'SByte' is not supported.
-#Disable Warning BC42016 ' Conversion from 'String' to 'SByte' is not supported.
-#Disable Warning BC42016 ' Conversion from 'String' to 'SByte' is not supported.
 
         Try
             Select Case neo_error("state")
