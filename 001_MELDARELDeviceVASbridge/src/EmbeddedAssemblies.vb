@@ -68,12 +68,12 @@ Public Module EmbeddedAssemblies
         ' start at zero capacity and grow.
         Dim length = If(instance.CanSeek, Convert.ToInt32(instance.Length), 0)
         Using result = New MemoryStream(length)
-            Dim num As Integer
+            Dim bytesRead As Integer
             Dim buffer = New Byte(4096) {}
             Do
-                num = instance.Read(buffer, 0, buffer.Length)
-                result.Write(buffer, 0, num)
-            Loop While num > 0
+                bytesRead = instance.Read(buffer, 0, buffer.Length)
+                result.Write(buffer, 0, bytesRead)
+            Loop While bytesRead > 0
             Return result.ToArray()
         End Using
     End Function
