@@ -8,7 +8,7 @@ Partial Public Class VASbridge
 
 #Region "Constants"
 
-    '/**	The Maximum COBRANET source id	*/
+    '/**	The first COBRANET source id	*/
     Public Const COBRANET_FIRST_SOURCE As Integer = 9
 
     '/**	The Length of COBRANET_SOURCES array	*/
