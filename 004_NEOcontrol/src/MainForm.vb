@@ -432,7 +432,7 @@ Public Class MainForm
 		End If
 	End Sub
 
-    Private Sub MainForm2_KeyUp(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
+    Private Sub MainForm_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
         ' Shift+Alt+C toggles config mode. KeyPreview is set in the designer so the form sees the
         ' keys even when a pane has focus. It acts on key-down: under Mono the main menu strip takes
         ' the keyboard at Alt+C, so the key-up never reaches the form.
@@ -883,7 +883,7 @@ L0:
         dockPanel.Hide()
         dockPanel.SuspendLayout()
 		Try
-			Dim Err As Boolean = False
+			Dim loadFailed As Boolean = False
             If File.Exists(filename) Then
                 ' The current layout is saved first, so a failed load can put it back.
                 Dim tmpFile As String = System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "temp.layout")
@@ -902,13 +902,13 @@ L0:
                         pCloseContentsAndPanes()
                         dockPanel.LoadFromXml(filename, deserializeDockContent)
                     Catch ex As Exception
-                        Err = True
+                        loadFailed = True
                         Exit For
                     End Try
                 Next
                 ' The restore uses a fresh DockPanel because the failed load may have left the old
                 ' one partly filled.
-                If Err Then
+                If loadFailed Then
 					pInitDockPanel()
                     dockPanel.LoadFromXml(tmpFile, deserializeDockContent)
 
@@ -945,27 +945,27 @@ L0:
         Return success
     End Function
 
-    Private Function pDeserializeLayoutFile(persistenString As String) As Object
-        If persistenString = GetType(frmSystemEvents).ToString Then
+    Private Function pDeserializeLayoutFile(persistString As String) As Object
+        If persistString = GetType(frmSystemEvents).ToString Then
             pCreateSystemEventsForm()
             Return frmEvents
-        ElseIf persistenString = GetType(frmSystemSources).ToString Then
+        ElseIf persistString = GetType(frmSystemSources).ToString Then
             pCreateSystemSourcesForm()
             Return frmSources
-        ElseIf persistenString = GetType(frmSystemZones).ToString Then
+        ElseIf persistString = GetType(frmSystemZones).ToString Then
             pCreateSystemZonesForm()
             Return frmZones
-        ElseIf persistenString = GetType(frmSystemZoneMaps).ToString Then
+        ElseIf persistString = GetType(frmSystemZoneMaps).ToString Then
             pCreateSystemZoneMapsForm()
             Return frmZoneMaps
         Else
             ' A persist string is either a bare type name or "type,params". It is split at the
             ' first comma, so the params part may itself contain commas. Unknown types return
             ' Nothing.
-            Dim index As Integer = persistenString.IndexOf(",")
+            Dim index As Integer = persistString.IndexOf(",")
             If index >= 0 Then
-                Dim type As String = persistenString.Substring(0, index)
-                Dim layoutParamString As String = persistenString.Substring(index + 1, persistenString.Length - index - 1)
+                Dim type As String = persistString.Substring(0, index)
+                Dim layoutParamString As String = persistString.Substring(index + 1, persistString.Length - index - 1)
                 If type = GetType(frmSystemZoneMaps).ToString Then
                     pCreateSystemZoneMapsForm(layoutParamString)
                     Return frmZoneMaps
@@ -1620,7 +1620,7 @@ L0:
     ''' about 0.5 + 9 * 0.1 = 1.4 s. The timer is stopped while a step runs and restarted after, so
     ''' ticks never pile up.
     ''' </summary>
-    Private Sub tmZnrVolChangeUpDown_Tick(sender As Object, e As EventArgs) Handles tmrZnVolChangeUp.Tick, tmrZnVolChangeDown.Tick
+    Private Sub tmrZnVolChangeUpDown_Tick(sender As Object, e As EventArgs) Handles tmrZnVolChangeUp.Tick, tmrZnVolChangeDown.Tick
         Static modifying As Boolean = False
         sender.Stop()
         If Not modifying Then
