@@ -26,7 +26,7 @@ Public Class frmSystemZoneMaps
 
     ' system devices
     Dim zns() As VASbridge.Zone = {} ' zones
-    Dim srcs() As VASbridge.AudioSource = {}, srcsCN() As VASbridge.AudioSource = {} ' sources (regular and canonical)
+    Dim srcs() As VASbridge.AudioSource = {}, srcsCN() As VASbridge.AudioSource = {} ' sources (regular and CobraNet)
     Dim _selectedZones() As UInt16 = {}
     Private _firstConnect As Boolean = True
 
@@ -116,19 +116,19 @@ Public Class frmSystemZoneMaps
             ' map bitmaps. It must stay identical to the list in GetPersistString, or saved
             ' layouts will not round-trip.
             ' XML, not JSON: Mono's JSON reader cannot read ISerializable types (maps, widgets, bitmaps).
-            Dim jsonFormatter As New DataContractSerializer(GetType(clsNEOsystemParams), {GetType(ZoneWidget2.ZoneWidget2()), GetType(ZoneWidget2.ZoneWidget2.eZoneWidgetMode), GetType(Bitmap)})
+            Dim serializer As New DataContractSerializer(GetType(clsNEOsystemParams), {GetType(ZoneWidget2.ZoneWidget2()), GetType(ZoneWidget2.ZoneWidget2.eZoneWidgetMode), GetType(Bitmap)})
             Dim stream As New System.IO.MemoryStream
             Dim buffer() As Byte = New UTF8Encoding().GetBytes(paramString)
             stream.Write(buffer, 0, buffer.Length)
             Dim sw As New System.IO.StreamWriter(stream)
             stream.Position = 0
-            Dim ip As clsNEOsystemParams = DirectCast(jsonFormatter.ReadObject(stream), clsNEOsystemParams)
+            Dim savedParams As clsNEOsystemParams = DirectCast(serializer.ReadObject(stream), clsNEOsystemParams)
             stream.Close()
             stream = Nothing
             buffer = Nothing
             sw.Close()
-            jsonFormatter = Nothing
-            NEOsystemParams = ip
+            serializer = Nothing
+            NEOsystemParams = savedParams
 
         Else
 
@@ -137,7 +137,7 @@ Public Class frmSystemZoneMaps
         End If
 
         ' Data contract deserialization runs no constructors or field initializers, so zoneMaps is
-        ' Nothing when the JSON has no maps. It is replaced with an empty dictionary so later code
+        ' Nothing when the XML has no maps. It is replaced with an empty dictionary so later code
         ' can enumerate it.
         If NEOsystemParams.zoneMaps IsNot Nothing Then
             For Each map As frmZoneMap In NEOsystemParams.zoneMaps.Values
@@ -226,7 +226,7 @@ Public Class frmSystemZoneMaps
         Dim s As String = MyBase.GetPersistString
         Dim stream As New System.IO.MemoryStream
         ' XML, as read back in New(paramString).
-        Dim jsonFormatter As New DataContractSerializer(GetType(clsNEOsystemParams), {GetType(ZoneWidget2.ZoneWidget2()), GetType(ZoneWidget2.ZoneWidget2.eZoneWidgetMode), GetType(Bitmap)})
+        Dim serializer As New DataContractSerializer(GetType(clsNEOsystemParams), {GetType(ZoneWidget2.ZoneWidget2()), GetType(ZoneWidget2.ZoneWidget2.eZoneWidgetMode), GetType(Bitmap)})
         Dim wNSP As New clsNEOsystemParams
         wNSP.ip = NEOsystemParams.ip
         wNSP.zoneMaps = New Dictionary(Of String, frmZoneMap)
@@ -239,7 +239,7 @@ Public Class frmSystemZoneMaps
         Next
         wNSP.selectedTab = tcZoneMaps.SelectedIndex
         wNSP.showVolumeControls = NEOsystemParams.showVolumeControls
-        jsonFormatter.WriteObject(stream, wNSP)
+        serializer.WriteObject(stream, wNSP)
 
         stream.Position = 0
         Dim sr As New System.IO.StreamReader(stream) ' you should use streamreader
@@ -251,7 +251,7 @@ Public Class frmSystemZoneMaps
         ' The persist string is the base DockContent persist string, a comma, then the XML of the
         ' maps, selected tab and volume flag.
         s &= "," & ss
-        jsonFormatter = Nothing
+        serializer = Nothing
 
         Return s
 
@@ -461,16 +461,16 @@ Public Class frmSystemZoneMaps
                                             ' "Remote".
                                             If zns(wZnIndex).EffectiveSource = 0 Then
                                                 .ZoneSrcName = String.Empty
-                                            ElseIf zns(wZnIndex).EffectiveSource < 9 Then
+                                            ElseIf zns(wZnIndex).EffectiveSource < VASbridge.COBRANET_FIRST_SOURCE Then
                                                 ' regular source
                                                 .ZoneSrcName = srcs(zns(wZnIndex).EffectiveSource - 1).Name
                                             Else
-                                                ' canonical source
-                                                If zns(wZnIndex).EffectiveSource - 9 >= srcsCN.Length Then
+                                                ' CobraNet source
+                                                If zns(wZnIndex).EffectiveSource - VASbridge.COBRANET_FIRST_SOURCE >= srcsCN.Length Then
                                                     ' remote sourse
                                                     .ZoneSrcName = "Remote"
                                                 Else
-                                                    .ZoneSrcName = srcsCN(zns(wZnIndex).EffectiveSource - 9).Name
+                                                    .ZoneSrcName = srcsCN(zns(wZnIndex).EffectiveSource - VASbridge.COBRANET_FIRST_SOURCE).Name
                                                 End If
                                             End If
                                             .ZoneSrcType = zns(wZnIndex).SourceType
@@ -854,18 +854,17 @@ Public Class frmSystemZoneMaps
         Try
             If data IsNot Nothing Then
 
-                Dim zoneNeObj As Collection = New Collection
+                Dim zoneKeys As Collection = New Collection
                 Dim zoneId As String
                 ' Zone ids are both item and key of the Collection. The SortedList source already
                 ' guarantees they are unique.
-                For i As Object = 0 To data.Count - 1
+                For i As Integer = 0 To data.Count - 1
                     zoneId = data.getbyindex(i)
-                    Dim zoneNumber As UInt16 = data.getbyindex(i)
-                    zoneNeObj.Add(zoneId, zoneId, Nothing, Nothing)
+                    zoneKeys.Add(zoneId, zoneId, Nothing, Nothing)
                 Next
 
                 For Each map As frmZoneMap In NEOsystemParams.zoneMaps.Values
-                    map.pZoneSelection(zoneNeObj, True)
+                    map.pZoneSelection(zoneKeys, True)
                     If map.Parent IsNot Nothing Then
                         If map.SelectedZonesCount > 0 Then
                             ' Bit 0 of the tab Tag marks a tab that has selected zones. The bit is
@@ -1200,8 +1199,8 @@ Public Class frmSystemZoneMaps
         ElseIf NEOsystemParams.zoneMaps.ContainsKey(mapName) Then
             If showErrors Then MsgBox(My.Resources.ErrorMapNameUsed,, OEM.cAPP_NAME)
             Return False
-        ElseIf mapName.Length > 32 Then
-            If showErrors Then MsgBox(String.Format(My.Resources.ErrorMapNameMaxLength, 32),, OEM.cAPP_NAME)
+        ElseIf mapName.Length > frmZoneMap.cMAX_NAME_LENGTH Then
+            If showErrors Then MsgBox(String.Format(My.Resources.ErrorMapNameMaxLength, frmZoneMap.cMAX_NAME_LENGTH),, OEM.cAPP_NAME)
             Return False
         Else
             Return True
