@@ -9,7 +9,7 @@ Public Class frmMapProperties
         InitializeComponent()
         Font = CustomFont.GetInstance(8.75F, FontStyle.Regular)
         ' These ranges bound the map size and grid spacing the dialog can return.
-        tbxName.MaxLength = 32
+        tbxName.MaxLength = frmZoneMap.cMAX_NAME_LENGTH
         nudMapWidth.Minimum = 400
         nudMapWidth.Maximum = 2000
         nudMapHeight.Minimum = 300
