@@ -21,7 +21,7 @@ Public Class frmZoneMap
     ''' Declared Long so the EncoderParameter overload taking a Long is chosen, which GDI+ expects
     ''' for Quality (0 to 100).
     ''' </summary>
-    Public Const DEFAULT_JPEG_COMPRESSION As Long = 100
+    Public Const DEFAULT_JPEG_QUALITY As Long = 100
     'MAP CONSTANTS
     Public Const cMIN_MAP_WIDTH As Integer = 400
     Public Const cMIN_MAP_HEIGHT As Integer = 300
@@ -451,7 +451,7 @@ Public Class frmZoneMap
         ' gets the same handlers and renderer as in pAddZones.
         Dim zonesRead As Object = info.GetValue(MapSrlzParams.Zones, GetType(Object))
         If zonesRead IsNot Nothing Then
-            For i As Object = 0 To zonesRead.length - 1
+            For i As Integer = 0 To zonesRead.length - 1
                 pnlMap.Controls.Add(zonesRead(i))
                 Zones.Add(String.Format("{0:0000}", zonesRead(i).zoneid), zonesRead(i))
                 Dim wz As ZoneWidget2.ZoneWidget2 = zonesRead(i)
@@ -480,12 +480,12 @@ Public Class frmZoneMap
             _selectedZones.Clear()
             For i As Integer = 0 To Zones.Count - 1
                 If Zones.Values(i).Exists Then
-                    Dim auxByte As Byte
-                    Dim sourceZoneSD As Boolean = Byte.TryParse(Zones.Values(i).ZoneSrc, auxByte)
-                    If sourceZoneSD Then
-                        If noSrcMode AndAlso auxByte = 0 Then
+                    Dim srcId As Byte
+                    Dim srcParsed As Boolean = Byte.TryParse(Zones.Values(i).ZoneSrc, srcId)
+                    If srcParsed Then
+                        If noSrcMode AndAlso srcId = 0 Then
                             sel = True
-                        ElseIf Array.IndexOf(srcIds, auxByte) >= 0 Then
+                        ElseIf Array.IndexOf(srcIds, srcId) >= 0 Then
                             sel = True
                         Else
                             sel = False
@@ -570,7 +570,6 @@ Public Class frmZoneMap
             Zones IsNot Nothing AndAlso Zones.Count > 0 Then
             _selectedZones.Clear()
             For i As Integer = 0 To Zones.Count - 1
-                Dim zoneStrKey As String = String.Format("{0:0000}", Zones.Values(i).ZoneId)
                 Zones.Values(i).Selected = False
             Next
             RaiseEvent evSelectZones(_selectedZones)
@@ -797,7 +796,7 @@ Public Class frmZoneMap
             Dim encoder = GetEncoder(Imaging.ImageFormat.Jpeg)
             Dim my_Encoder = System.Drawing.Imaging.Encoder.Quality
             Dim myEncoderParameters = New Imaging.EncoderParameters(1)
-            Dim myEncoderParameter = New Imaging.EncoderParameter(my_Encoder, DEFAULT_JPEG_COMPRESSION)
+            Dim myEncoderParameter = New Imaging.EncoderParameter(my_Encoder, DEFAULT_JPEG_QUALITY)
             myEncoderParameters.Param(0) = myEncoderParameter
             image.Save(ms, encoder, myEncoderParameters)
         Else
@@ -1200,7 +1199,6 @@ Public Class frmZoneMap
     End Sub
 
     Private Sub tmrMapScrolling_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrMapScrolling.Tick
-        Static wzDraggingPrev = False
         If (wzDragging Or dragSelection) And oDraggingObject IsNot Nothing Then
             pnlMapContainer.ScrollControlIntoView(oDraggingObject)
         End If
@@ -1480,19 +1478,19 @@ Public Class frmZoneMap
     Private Sub LoadBackgroundImageToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles LoadToolStripMenuItem.Click
         Dim oFd As New OpenFileDialog
         If oFd.ShowDialog = Windows.Forms.DialogResult.OK Then
-            Dim r As Boolean = True
+            Dim loaded As Boolean = True
             If oFd.FileName IsNot Nothing Or oFd.FileName <> String.Empty Then
                 Dim bm As Bitmap = Nothing
                 Try
                     bm = New Bitmap(oFd.FileName)
                 Catch ex As Exception
                     MsgBox(My.Resources.ErrorImgMapFileNotValid, vbOKOnly, OEM.cAPP_NAME)
-                    r = False
+                    loaded = False
                 End Try
                 ' The old image is disposed only after the new one loaded, so a failed load keeps
                 ' the current background. A Bitmap built from a file keeps that file locked while
                 ' the Bitmap exists.
-                If r Then
+                If loaded Then
                     If _img IsNot Nothing Then
                         _img.Dispose()
                     End If
@@ -1619,7 +1617,7 @@ Public Class frmZoneMap
         End If
     End Sub
 
-    Private Sub frmZoneMap_Deactivate(sender As Object, e As System.EventArgs) Handles Me.Leave
+    Private Sub frmZoneMap_Leave(sender As Object, e As System.EventArgs) Handles Me.Leave
         ttZoneMap.RemoveAll()
     End Sub
 
@@ -1627,7 +1625,7 @@ Public Class frmZoneMap
         ttZoneMap.RemoveAll()
     End Sub
 
-    Private Sub frmZoneMap_LostFocus(sender As Object, e As System.EventArgs) Handles Me.Deactivate
+    Private Sub frmZoneMap_Deactivate(sender As Object, e As System.EventArgs) Handles Me.Deactivate
         ttZoneMap.RemoveAll()
     End Sub
 
