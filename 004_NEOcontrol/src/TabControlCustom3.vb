@@ -178,8 +178,6 @@ Public Class TabControlCustom3
             Dim tabpage As TabPage = Me.GetTabPageFromXY(e.X, e.Y)
             If Not (tabpage Is Nothing) Then
                 If Array.IndexOf(_ExcludedTabs, Me.TabPages.IndexOf(tabpage)) < 0 Then
-                    Dim tabMouseOvered As Rectangle = Me.GetTabRect(Me.TabPages.IndexOf(tabpage))
-
                     ' The pan cursor points the way the tab would move.
                     If Me.TabPages.IndexOf(tabpage) < Me.TabPages.IndexOf(_SourceTabPage) Then
                         Me.Cursor = Cursors.PanWest
@@ -212,8 +210,6 @@ Public Class TabControlCustom3
                 ' cleared.
                 If Not (tabpage.Equals(_SourceTabPage)) Then
                     If Array.IndexOf(_ExcludedTabs, Me.TabPages.IndexOf(tabpage)) < 0 Then
-                        Dim tabRect2 As Rectangle = Me.GetTabRect(Me.TabPages.IndexOf(tabpage))
-
                         ' Moving left: the target's index does not change when the source is
                         ' removed, so inserting there puts the source just before the target.
                         If Me.TabPages.IndexOf(tabpage) < Me.TabPages.IndexOf(_SourceTabPage) Then
@@ -349,12 +345,12 @@ Public Class TabControlCustom3
             End If
 
             Dim rectFill As SolidBrush
-            Dim _x As Boolean = False
+            Dim tagSelected As Boolean = False
             If flagVal IsNot Nothing Then
                 ' The Tag is combined with a late-bound And, so it must hold a numeric value.
-                _x = (flagVal And &H1)
+                tagSelected = (flagVal And cTAG_SELECTED_ITEMS)
             End If
-            If _x Then
+            If tagSelected Then
                 rectFill = New SolidBrush(_defaultTaggedSelectionColor)
             Else
                 rectFill = New SolidBrush(Color.FromArgb(200, 200, 200))
@@ -388,9 +384,9 @@ Public Class TabControlCustom3
         If flagVal Is Nothing Then
             flagVal = cTAG_NOTHING
         End If
-        Dim bTagSelected As Boolean = flagVal And &H1
-        Dim bTagFlt As Boolean = flagVal And 2
-        Dim bTagEmg As Boolean = flagVal And 4
+        Dim bTagSelected As Boolean = flagVal And cTAG_SELECTED_ITEMS
+        Dim bTagFlt As Boolean = flagVal And cTAG_FLT_ITEMS
+        Dim bTagEmg As Boolean = flagVal And cTAG_EMG_ITEMS
 
 
         targetGraphics.SmoothingMode = System.Drawing.Drawing2D.SmoothingMode.AntiAlias
