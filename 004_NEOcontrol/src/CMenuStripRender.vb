@@ -219,8 +219,8 @@ Public Class CustomMenuStripRenderer
             ' the full grey.
             Dim r As New Rectangle(Point.Empty, e.ToolStrip.Size)
 
-            Dim b As Color = Color.FromArgb(128, 128, 128)
-            Dim e1 As Color = Color.White
+            Dim endColor As Color = Color.FromArgb(128, 128, 128)
+            Dim startColor As Color = Color.White
 
             Dim mb As New Pen(Color.Black)
 
@@ -229,7 +229,7 @@ Public Class CustomMenuStripRenderer
             Try
 
                 ' The vertical gradient runs white at the top to grey at the bottom.
-                Using b2 As LinearGradientBrush = New LinearGradientBrush(r, e1, b, LinearGradientMode.Vertical)
+                Using b2 As LinearGradientBrush = New LinearGradientBrush(r, startColor, endColor, LinearGradientMode.Vertical)
 
                     If e.Item.Visible Then e.Graphics.FillRectangle(b2, rc)
 
@@ -265,9 +265,9 @@ Public Class CustomMenuStripRenderer
             '--- GradienBrush
             Dim r As New Rectangle(Point.Empty, e.Item.Size)
 
-            Dim e1 As Color = Color.FromArgb(180, 180, 180)
+            Dim fillColor As Color = Color.FromArgb(180, 180, 180)
 
-            Using b2 As SolidBrush = New SolidBrush(e1)
+            Using b2 As SolidBrush = New SolidBrush(fillColor)
 
                 If e.Item.Visible Then e.Graphics.FillRectangle(b2, r)
 
@@ -279,10 +279,10 @@ Public Class CustomMenuStripRenderer
             Dim r As New Rectangle(Point.Empty, e.Item.Size)
 
             ' A pressed "mnuPrincipal" item gets a grey-to-white gradient with a black frame.
-            Dim e1 As Color = Color.FromArgb(200, 200, 200)
-            Dim e2 As Color = Color.White
+            Dim startColor As Color = Color.FromArgb(200, 200, 200)
+            Dim endColor As Color = Color.White
 
-            Using b2 As LinearGradientBrush = New LinearGradientBrush(r, e1, e2, LinearGradientMode.Vertical)
+            Using b2 As LinearGradientBrush = New LinearGradientBrush(r, startColor, endColor, LinearGradientMode.Vertical)
 
                 If e.Item.Visible Then e.Graphics.FillRectangle(b2, r)
 
@@ -321,7 +321,7 @@ Public Class CustomMenuStripRenderer
         Dim textColor As Color = e.TextColor
         ' The font size follows the item, but the style is always Regular, so bold or italic set
         ' on an item is not shown.
-        Dim font__1 As Font = CustomFont.GetInstance(e.Item.Font.Size, FontStyle.Regular)
+        Dim itemFont As Font = CustomFont.GetInstance(e.Item.Font.Size, FontStyle.Regular)
         ' Mnemonic markers are removed and an escaped "&&" stays one ampersand. "&File" becomes
         ' "File", and "A && B" becomes "A & B".
         Dim text As String = e.Text.Replace("&&", vbNullChar).Replace("&", [String].Empty).Replace(vbNullChar, "&")
@@ -370,11 +370,11 @@ Public Class CustomMenuStripRenderer
 
                 ' The text starts at the text rectangle's location but takes the item's content
                 ' size as its layout box.
-                e.Graphics.DrawString(text, font__1, textBrush, New RectangleF(textRectangle.Location, e.Item.ContentRectangle.Size), sf)
+                e.Graphics.DrawString(text, itemFont, textBrush, New RectangleF(textRectangle.Location, e.Item.ContentRectangle.Size), sf)
 
             Else
 
-                e.Graphics.DrawString(text, font__1, textBrush, New RectangleF(textRectangle.Location, rect.Size))
+                e.Graphics.DrawString(text, itemFont, textBrush, New RectangleF(textRectangle.Location, rect.Size))
 
             End If
         End Using
@@ -388,31 +388,31 @@ Public Class CustomMenuStripRenderer
     Public Shared Sub hToolStripComboBoxPaint(ByVal sender As Object, ByVal e As PaintEventArgs)
 
         Dim cFore As Color = Color.FromArgb(0, 0, 0)
-        Dim b1 As New Pen(cFore)
+        Dim borderPen As New Pen(cFore)
 
         ' The border follows the whole control, not only the area being repainted.
         Dim rcBorder As Rectangle = New Rectangle(0, 0, sender.Width - 1, sender.Height - 1)
 
         e.ClipRectangle.Inflate(1, 1)
 
-        If sender.visible Then e.Graphics.DrawRectangle(b1, rcBorder)
+        If sender.visible Then e.Graphics.DrawRectangle(borderPen, rcBorder)
 
-        b1.Dispose()
+        borderPen.Dispose()
 
     End Sub
 
     Public Shared Sub hToolStripDropDownButtonPaint(ByVal sender As Object, ByVal e As PaintEventArgs)
 
         Dim gColor As Color = Color.FromArgb(128, 128, 128)
-        Dim b As New Pen(gColor)
+        Dim borderPen As New Pen(gColor)
 
         ' Inset by one pixel on each side: an 80 x 22 button gives a border at 1,1,78,20.
         Dim rcBorder As Rectangle = New Rectangle(0, 0, sender.Width, sender.Height)
         rcBorder.Inflate(-1, -1)
 
-        e.Graphics.DrawRectangle(b, rcBorder)
+        e.Graphics.DrawRectangle(borderPen, rcBorder)
 
-        b.Dispose()
+        borderPen.Dispose()
 
     End Sub
 
