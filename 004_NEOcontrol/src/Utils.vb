@@ -29,35 +29,35 @@ Module Utils
 
     Public Function GetFontForTextBoxHeight(ByVal TextBoxHeight As Integer, ByVal OriginalFont As Font) As Font
         Dim Height As Single = CSng(TextBoxHeight)
-        Dim _GetFontForTextBoxHeight As Font
+        Dim fnt As Font
         ' Pixel units let the new size be worked out directly from the box height in pixels,
         ' whatever the screen DPI.
-        _GetFontForTextBoxHeight = New Font(OriginalFont.FontFamily, OriginalFont.Size, OriginalFont.Style, GraphicsUnit.Pixel)
+        fnt = New Font(OriginalFont.FontFamily, OriginalFont.Size, OriginalFont.Style, GraphicsUnit.Pixel)
         ' Clamping to 8 keeps (Height - 7) at least 1, so the em size passed to Font stays
         ' positive. A smaller height would give a zero or negative size, which Font rejects.
         If (Height < 8) Then Height = 8
-        Dim ascent As Single = CSng(_GetFontForTextBoxHeight.FontFamily.GetEmHeight(_GetFontForTextBoxHeight.Style))
-        Dim spacing As Single = CSng(_GetFontForTextBoxHeight.FontFamily.GetLineSpacing(_GetFontForTextBoxHeight.Style))
+        Dim emHeight As Single = CSng(fnt.FontFamily.GetEmHeight(fnt.Style))
+        Dim spacing As Single = CSng(fnt.FontFamily.GetLineSpacing(fnt.Style))
         ' Scales the usable height (box height minus 7 px) from line spacing down to em height.
         ' For example, a 27 px box with em height 2048 and line spacing 2560 gives 20 * 2048 /
         ' 2560 = 16 px.
-        Dim newEmHeight As Single = (Height - 7) * ascent / spacing
+        Dim newEmHeight As Single = (Height - 7) * emHeight / spacing
         ' The pixel-unit font above was needed only for the measures, so it is released here.
-        _GetFontForTextBoxHeight.Dispose()
-        _GetFontForTextBoxHeight = New Font(OriginalFont.FontFamily, newEmHeight, OriginalFont.Style, GraphicsUnit.Pixel)
-        Return _GetFontForTextBoxHeight
+        fnt.Dispose()
+        fnt = New Font(OriginalFont.FontFamily, newEmHeight, OriginalFont.Style, GraphicsUnit.Pixel)
+        Return fnt
     End Function
 
     Public Function fsPathShortener(ByVal path As String) As String
         Dim regex As String = "^(\w+:|)(\\[^\\]+\\[^\\]+\\).*(\\[^\\]+\\[^\\]+)$"
         Dim newPath As String = "$1$2...$3"
-        Dim fs_PathShortener As String
+        Dim shortPath As String
         If System.Text.RegularExpressions.Regex.IsMatch(path, regex) Then
-            fs_PathShortener = System.Text.RegularExpressions.Regex.Replace(path, regex, newPath)
+            shortPath = System.Text.RegularExpressions.Regex.Replace(path, regex, newPath)
         Else
-            fs_PathShortener = path
+            shortPath = path
         End If
-        Return fs_PathShortener
+        Return shortPath
     End Function
 
     'Opens external url in default internet browser
