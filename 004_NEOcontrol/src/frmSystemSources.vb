@@ -384,7 +384,7 @@ L0:
 
         On Error GoTo L0
 
-        Dim bDelta As SByte = 1
+        Dim sDelta As SByte = 1
         Dim uSrcId As UInt16 = 0
         Dim sVol As SByte = 0
         Dim uaSrcIds() As UInt16 = {}
@@ -393,15 +393,15 @@ L0:
         If dgvSources.SelectedRows.Count >= 1 Then
 
             If sender.Equals(tsbSourceVolumeDown) Then
-                bDelta = -1
+                sDelta = -1
             End If
 
             For i = 0 To dgvSources.SelectedRows.Count - 1
                 If UInt16.TryParse(dgvSources.SelectedRows(i).Cells(IdSrc.Index).Value, uSrcId) Then
                     ' Example: a gain of 10 stepped up gives 11, which is outside -100..10, so
                     ' that row is left unchanged and is not sent.
-                    sVol = dgvSources.SelectedRows(i).Cells(GainSrc.Index).Value + bDelta
-                    If sVol <= 10 And sVol >= -100 Then
+                    sVol = dgvSources.SelectedRows(i).Cells(GainSrc.Index).Value + sDelta
+                    If sVol <= INPUT_DEFAULT_MAX_VOL And sVol >= INPUT_DEFAULT_MIN_VOL Then
                         dgvSources.SelectedRows(i).Cells(GainSrc.Index).Value = sVol
                         ReDim Preserve uaSrcIds(uaSrcIds.Length)
                         ReDim Preserve saVols(saVols.Length)
@@ -497,7 +497,7 @@ L0:
     ''' Elapsed of a System.Timers.Timer without a SynchronizingObject runs on a pool thread, hence
     ''' the marshalling in pRequestSourcesUpdate.
     ''' </summary>
-    Private Sub tmrSafe_Tick(sender As Object, e As EventArgs) Handles tmrSafeSourcesUpdate.Elapsed
+    Private Sub tmrSafeSourcesUpdate_Elapsed(sender As Object, e As EventArgs) Handles tmrSafeSourcesUpdate.Elapsed
 
         tmrSafeSourcesUpdate.Stop()
         pRequestSourcesUpdate()
