@@ -12,7 +12,7 @@ Module DatagridUtils
     ''' CellPainting handler: selected cells are painted in cBACKCOLOR_DGV_ROW_SELECTED and keep their
     ''' own text colour.
     ''' </summary>
-    Friend Sub dataGridView1_CellPainting(sender As Object, e As DataGridViewCellPaintingEventArgs)
+    Friend Sub hSelectedCellPainting(sender As Object, e As DataGridViewCellPaintingEventArgs)
         If e.RowIndex < 0 OrElse (e.State And DataGridViewElementStates.Selected) = 0 Then Exit Sub
         e.CellStyle.SelectionBackColor = cBACKCOLOR_DGV_ROW_SELECTED
         e.CellStyle.SelectionForeColor = e.CellStyle.ForeColor

@@ -20,7 +20,7 @@ Public Class frmDiscover
         ' Add any initialization after the InitializeComponent() call.
         Me.Font = CustomFont.GetInstance(8.75, FontStyle.Regular)
 
-        AddHandler dgvDevices.CellPainting, AddressOf DatagridUtils.dataGridView1_CellPainting
+        AddHandler dgvDevices.CellPainting, AddressOf DatagridUtils.hSelectedCellPainting
 
     End Sub
 

@@ -40,7 +40,7 @@ Public Class frmSystemEvents
 
         tsbSendTrigger.Enabled = False
 
-        AddHandler dgvUdpTriggers.CellPainting, AddressOf DatagridUtils.dataGridView1_CellPainting
+        AddHandler dgvUdpTriggers.CellPainting, AddressOf DatagridUtils.hSelectedCellPainting
 
     End Sub
 

@@ -64,7 +64,7 @@ Public Class frmSystemSources
                        WeifenLuo.WinFormsUI.Docking.DockAreas.DockRight Or _
                        WeifenLuo.WinFormsUI.Docking.DockAreas.DockBottom
 
-        AddHandler dgvSources.CellPainting, AddressOf DatagridUtils.dataGridView1_CellPainting
+        AddHandler dgvSources.CellPainting, AddressOf DatagridUtils.hSelectedCellPainting
 
     End Sub
 

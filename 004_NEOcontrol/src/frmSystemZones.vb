@@ -43,7 +43,7 @@ Public Class frmSystemZones
             DatagridUtils.pApplyColumnWidths(dgvZones, persistString)
         End If
 
-        AddHandler dgvZones.CellPainting, AddressOf DatagridUtils.dataGridView1_CellPainting
+        AddHandler dgvZones.CellPainting, AddressOf DatagridUtils.hSelectedCellPainting
 
     End Sub
 
