@@ -1,7 +1,7 @@
 Public Class frmMapProperties
 
     ''' <summary>
-    ''' Names that pValidateParams rejects; filled by the caller before showing.
+    ''' Names that fbValidateParams rejects; filled by the caller before showing.
     ''' </summary>
     Public UsedNames As List(Of String)
 
@@ -10,16 +10,16 @@ Public Class frmMapProperties
         Font = CustomFont.GetInstance(8.75F, FontStyle.Regular)
         ' These ranges bound the map size and grid spacing the dialog can return.
         tbxName.MaxLength = frmZoneMap.cMAX_NAME_LENGTH
-        nudMapWidth.Minimum = 400
-        nudMapWidth.Maximum = 2000
-        nudMapHeight.Minimum = 300
-        nudMapHeight.Maximum = 2000
-        nudGridX.Minimum = 2
-        nudGridX.Maximum = 100
-        nudGridY.Minimum = 2
-        nudGridY.Maximum = 100
-        nudGridX.Value = 10
-        nudGridY.Value = 10
+        nudMapWidth.Minimum = frmZoneMap.cMIN_MAP_WIDTH
+        nudMapWidth.Maximum = frmZoneMap.cMAX_MAP_WIDTH
+        nudMapHeight.Minimum = frmZoneMap.cMIN_MAP_HEIGHT
+        nudMapHeight.Maximum = frmZoneMap.cMAX_MAP_HEIGHT
+        nudGridX.Minimum = frmZoneMap.cMIN_GRID_DISTANCE
+        nudGridX.Maximum = frmZoneMap.cMAX_GRID_DISTANCE
+        nudGridY.Minimum = frmZoneMap.cMIN_GRID_DISTANCE
+        nudGridY.Maximum = frmZoneMap.cMAX_GRID_DISTANCE
+        nudGridX.Value = frmZoneMap.cDEFAULT_GRID_DISTANCE
+        nudGridY.Value = frmZoneMap.cDEFAULT_GRID_DISTANCE
         UsedNames = New List(Of String)
     End Sub
 
@@ -29,7 +29,7 @@ Public Class frmMapProperties
 
         If dlgFileOpen.ShowDialog() = DialogResult.OK Then
 
-            Dim b As Boolean = True
+            Dim loaded As Boolean = True
 
             If dlgFileOpen.FileName IsNot Nothing Or dlgFileOpen.FileName <> String.Empty Then
                 Dim bmp As Bitmap = Nothing
@@ -43,11 +43,11 @@ Public Class frmMapProperties
                     End Using
                 Catch ex As Exception
                     MsgBox(My.Resources.ErrorImgMapFileNotValid, MsgBoxStyle.Critical, OEM.cAPP_NAME)
-                    b = False
+                    loaded = False
 
                 End Try
 
-                If b Then
+                If loaded Then
                     pbxImagePreview.BackgroundImage = bmp
                     btnGetSize.Enabled = True
                     btnRemove.Enabled = True
@@ -61,7 +61,7 @@ Public Class frmMapProperties
 
     Private Sub btnOk_Click(sender As Object, e As EventArgs) Handles btnOk.Click
         Dim msg As String = String.Empty
-        If Not pValidateParams(msg) Then
+        If Not fbValidateParams(msg) Then
             MsgBox(msg, MsgBoxStyle.Exclamation, OEM.cAPP_NAME)
             ' btnOk has no DialogResult of its own: Mono closes a dialog as soon as a button's
             ' DialogResult is set, before Click runs. OK is set here only after the check.
@@ -80,19 +80,19 @@ Public Class frmMapProperties
     ''' <summary>
     ''' Returns False with msg set to the text to show; msg is left unchanged when True.
     ''' </summary>
-    Private Function pValidateParams(ByRef msg As String) As Boolean
+    Private Function fbValidateParams(ByRef msg As String) As Boolean
 
-        Dim b As Boolean = True
+        Dim valid As Boolean = True
 
         If tbxName.Text.Trim = String.Empty Then
             msg = My.Resources.WarningMapNameCantBeEmptyString
-            b = False
+            valid = False
         ElseIf UsedNames.Contains(tbxName.Text) Then
             msg = My.Resources.ErrorMapNameUsed
-            b = False
+            valid = False
         End If
 
-        Return b
+        Return valid
 
     End Function
 
@@ -122,7 +122,7 @@ Public Class frmMapProperties
 
     End Sub
 
-    Private Sub lblGridColorSelect_Click(sender As Object, e As EventArgs) Handles pbxGridColor.Click
+    Private Sub pbxGridColor_Click(sender As Object, e As EventArgs) Handles pbxGridColor.Click
 
         ColorDialogSelect.Color = pbxGridColor.BackColor
 
@@ -132,7 +132,7 @@ Public Class frmMapProperties
 
     End Sub
 
-    Private Sub lblBackColorSelect_Click(sender As Object, e As EventArgs) Handles pbxBackColor.Click
+    Private Sub pbxBackColor_Click(sender As Object, e As EventArgs) Handles pbxBackColor.Click
 
         ColorDialogSelect.Color = pbxBackColor.BackColor
         If ColorDialogSelect.ShowDialog = DialogResult.OK Then
@@ -140,7 +140,7 @@ Public Class frmMapProperties
         End If
     End Sub
 
-    Private Sub lblBackColor_BackColorChanged(sender As Object, e As EventArgs) Handles pbxBackColor.BackColorChanged, pbxGridColor.BackColorChanged
+    Private Sub pbxColor_BackColorChanged(sender As Object, e As EventArgs) Handles pbxBackColor.BackColorChanged, pbxGridColor.BackColorChanged
 
         Dim pbx As PictureBox = CType(sender, PictureBox)
         pbx.SuspendLayout()
