@@ -257,7 +257,7 @@ Public Class frmSystemZoneMaps
 
     End Function
 
-    Private Sub Form1_FormClosed(sender As Object, e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+    Private Sub frmSystemZoneMaps_FormClosed(sender As Object, e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
 
         ' The shared dialog is not owned by the form's component container, so it is closed
         ' explicitly.
@@ -276,7 +276,7 @@ Public Class frmSystemZoneMaps
 
 #Region "Form stuff"
 
-    Private Sub Form1_Load(sender As Object, e As System.EventArgs) Handles Me.Load
+    Private Sub frmSystemZoneMaps_Load(sender As Object, e As System.EventArgs) Handles Me.Load
 
         turnOn_WS_EX_COMPOSITED()
 
@@ -305,19 +305,19 @@ Public Class frmSystemZoneMaps
 
     End Sub
 
-    Private Sub frmNEOsystem_GotFocus(sender As Object, e As System.EventArgs) Handles Me.Activated
+    Private Sub frmSystemZoneMaps_Activated(sender As Object, e As System.EventArgs) Handles Me.Activated
 
         pSetActive(True)
 
     End Sub
 
-    Private Sub frmNEOsystem_Deactivate(sender As Object, e As System.EventArgs) Handles Me.Deactivate
+    Private Sub frmSystemZoneMaps_Deactivate(sender As Object, e As System.EventArgs) Handles Me.Deactivate
 
         pSetActive(False)
 
     End Sub
 
-    Private Sub frmNEOsystem_DockStateChanged(sender As Object, e As System.EventArgs) Handles Me.DockStateChanged
+    Private Sub frmSystemZoneMaps_DockStateChanged(sender As Object, e As System.EventArgs) Handles Me.DockStateChanged
 
         If Me.DockState = WeifenLuo.WinFormsUI.Docking.DockState.Float Then
             Dim wFloatingWinow = Me.Pane?.FloatWindow
@@ -325,7 +325,7 @@ Public Class frmSystemZoneMaps
 
     End Sub
 
-    Private Sub frmNEOsystem_DockChanged(sender As Object, e As System.EventArgs) Handles Me.DockChanged
+    Private Sub frmSystemZoneMaps_DockChanged(sender As Object, e As System.EventArgs) Handles Me.DockChanged
 
     End Sub
 
@@ -420,9 +420,6 @@ Public Class frmSystemZoneMaps
 
         Try
             Me.SuspendLayout()
-
-            ' Устанавливаем количество зон, которое определено в настройках
-            Dim ZoneCount As UInt16 = CType(zns.Length, UInt16)
 
             tcZoneMaps.SuspendLayout()
             If tcZoneMaps.TabCount >= 1 Then
@@ -749,7 +746,7 @@ Public Class frmSystemZoneMaps
 
     End Sub
 
-    Private Sub btnRemoveZoneMap_Click_1(sender As Object, e As System.EventArgs) Handles btnRemoveZoneMap.Click
+    Private Sub btnRemoveZoneMap_Click(sender As Object, e As System.EventArgs) Handles btnRemoveZoneMap.Click
         If tcZoneMaps.TabCount >= 1 And tcZoneMaps.SelectedIndex >= 0 AndAlso tcZoneMaps.SelectedTab IsNot Nothing Then
             If MsgBox(String.Format(My.Resources.WarningMapRemoval, tcZoneMaps.SelectedTab.Text.TrimEnd), MsgBoxStyle.OkCancel, OEM.cAPP_NAME) = MsgBoxResult.Ok Then
 
@@ -817,7 +814,7 @@ Public Class frmSystemZoneMaps
 
     End Sub
 
-    Private Sub tcZoneMaps_TabIndexChanged(sender As Object, e As System.EventArgs) Handles tcZoneMaps.SelectedIndexChanged
+    Private Sub tcZoneMaps_SelectedIndexChanged(sender As Object, e As System.EventArgs) Handles tcZoneMaps.SelectedIndexChanged
         pNeedUpdate()
         tcZoneMaps.Refresh()
         pUpdateZoneMapEditControls()
@@ -836,7 +833,7 @@ Public Class frmSystemZoneMaps
 
     Private Sub hZoneMapZoneSelect(ids As SortedList)
 
-        thrMapZoneSelect(ids)
+        pMapZoneSelect(ids)
 
         ' With an empty list this declares a zero-length array. Listeners then receive an empty
         ' selection, not Nothing.
@@ -849,7 +846,7 @@ Public Class frmSystemZoneMaps
 
     End Sub
 
-    Private Sub thrMapZoneSelect(data As Object)
+    Private Sub pMapZoneSelect(data As Object)
 
         Try
             If data IsNot Nothing Then
@@ -901,7 +898,7 @@ Public Class frmSystemZoneMaps
                 Next
             End If
 
-            thrMapZoneSelect(wZNids)
+            pMapZoneSelect(wZNids)
 
         Catch ex As Exception
         Finally
