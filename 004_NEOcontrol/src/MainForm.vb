@@ -717,9 +717,9 @@ L0:
 		On Error GoTo L0
 		' The static flag blocks reentrant calls while a connection is being switched. On Error
 		' makes sure it is cleared on every way out.
-		Static doit As Boolean = False
-		If doit Then Exit Sub
-		doit = True
+		Static connecting As Boolean = False
+		If connecting Then Exit Sub
+		connecting = True
 		' Reconnects only for a new address, or for the same address when no connection is active.
 		' A request for the address already in use is ignored.
 		If layoutParams.ip Is Nothing OrElse layoutParams.ip.ToString <> ip OrElse ((layoutParams.ip.ToString = ip) And Not _connectionActive) Then
@@ -739,7 +739,7 @@ L0:
 			End If
 		End If
 L0:
-		doit = False
+		connecting = False
 	End Sub
 
 	Private Sub hDiscoverCancelConnection()
@@ -1262,8 +1262,8 @@ L0:
     Private Function pLoadDefaultLayout() As Boolean
         Dim success As Boolean = False
         Try
-            Dim _DefaultLayoutFile As String = System.IO.Path.Combine(New String() {My.Application.Info.DirectoryPath, "Resources", "Layouts", "startup_layout"})
-            success = fbLoadLayout(_DefaultLayoutFile)
+            Dim startupLayoutFile As String = System.IO.Path.Combine(New String() {My.Application.Info.DirectoryPath, "Resources", "Layouts", "startup_layout"})
+            success = fbLoadLayout(startupLayoutFile)
         Catch ex As Exception
             success = False
         End Try
@@ -1344,15 +1344,15 @@ L0:
 				pSetFullScreenMode(layoutParams.fullScreen)
 			End If
 			If prefsDialog.cbxLanguage.SelectedIndex <> sIdx Then
-				Dim msg_es As String = My.Resources.WarningChangeLanguageReset
+				Dim msgCurrent As String = My.Resources.WarningChangeLanguageReset
 					' The warning is read once in the chosen culture and once in the current one,
 					' so it is shown in both languages. The current culture is then restored, and
 					' the new choice is only saved for the next start.
 					My.Application.ChangeUICulture(Main.aLanguageOptions(prefsDialog.cbxLanguage.SelectedIndex))
-                Dim msg_opt As String = My.Resources.WarningChangeLanguageReset
+                Dim msgChosen As String = My.Resources.WarningChangeLanguageReset
                 My.Application.ChangeUICulture(Main.sLanguageSelected)
                 Utils.pChangeMyAppScopedSetting("Language", Main.aLanguageOptions(prefsDialog.cbxLanguage.SelectedIndex))
-					MsgBox(msg_es & vbCrLf & vbCrLf & msg_opt, MsgBoxStyle.Exclamation)
+					MsgBox(msgCurrent & vbCrLf & vbCrLf & msgChosen, MsgBoxStyle.Exclamation)
 			End If
 		End If
 	End Sub
@@ -1570,20 +1570,20 @@ L0:
             If Not tmrSafeZonesUpdate.Enabled OrElse Not selectedZones.OrderBy(Function(z) z).SequenceEqual(selectedZonesGainIds) Then
                 ' The sort works in place on whatever array was last assigned to selectedZones,
                 ' including one handed in by a selection event. The three gain arrays are filled
-                ' in this sorted order, so index vu means the same zone in all four arrays.
+                ' in this sorted order, so index i means the same zone in all four arrays.
                 Array.Sort(selectedZones)
 				ReDim selectedZonesGain(selectedZones.Length-1)
 				ReDim selectedZonesGainMax(selectedZones.Length-1)
                 ReDim selectedZonesGainMin(selectedZones.Length-1)
 				_mtxZonesUpdate.WaitOne()
-                For vu As Integer = 0 To selectedZones.Length - 1
+                For i As Integer = 0 To selectedZones.Length - 1
                     ' Zone ids are used as 1-based positions in zns, so id N reads zns(N - 1). An
                     ' id above zns.Length keeps gain, max and min at 0, so the step loop below
                     ' never moves it.
-                    If selectedZones(vu) <= zns.Length Then
-                        selectedZonesGain(vu) = zns(selectedZones(vu) - 1).Gain
-                        selectedZonesGainMax(vu) = zns(selectedZones(vu) - 1).GainMax
-                        selectedZonesGainMin(vu) = zns(selectedZones(vu) - 1).GainMin
+                    If selectedZones(i) <= zns.Length Then
+                        selectedZonesGain(i) = zns(selectedZones(i) - 1).Gain
+                        selectedZonesGainMax(i) = zns(selectedZones(i) - 1).GainMax
+                        selectedZonesGainMin(i) = zns(selectedZones(i) - 1).GainMin
                     End If
                 Next
 				_mtxZonesUpdate.ReleaseMutex()
@@ -1655,11 +1655,11 @@ L0:
                     If modifying Then Exit Sub
                 End If
                 modifying = True
-                For vu As Integer = 0 To selectedZonesGain.Length - 1
+                For i As Integer = 0 To selectedZonesGain.Length - 1
                     ' Each step moves a zone by one unit and stops at that zone's own GainMin or
                     ' GainMax, so zones with different limits stop independently.
-                    If dir > 0 And selectedZonesGain(vu) < selectedZonesGainMax(vu) Or dir < 0 And selectedZonesGain(vu) > selectedZonesGainMin(vu) Then
-                        selectedZonesGain(vu) += dir
+                    If dir > 0 And selectedZonesGain(i) < selectedZonesGainMax(i) Or dir < 0 And selectedZonesGain(i) > selectedZonesGainMin(i) Then
+                        selectedZonesGain(i) += dir
                     End If
                 Next
                 ' The views are updated only when the device accepts the whole call. The local
