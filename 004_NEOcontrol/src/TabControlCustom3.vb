@@ -458,28 +458,28 @@ Public Class TabControlCustom3
                 End Using
 
                 If bTagEmg And bTagFlt Then
-                    Dim closeButtonRect0 As New Rectangle(contentRect.Right - CloseButtonHeight, 0, CloseButtonHeight, CloseButtonHeight)
+                    Dim fltIconRect As New Rectangle(contentRect.Right - CloseButtonHeight, 0, CloseButtonHeight, CloseButtonHeight)
                     ' With both flags set, the fault icon sits one slot left of the emergency
                     ' icon.
-                    closeButtonRect0.Offset(-3 - CloseButtonHeight, (contentRect.Height - closeButtonRect0.Height) \ 2)
-                    closeButtonRect0.Inflate(-1, -1)
-                    DrawFltIcon(g, closeButtonRect0)
+                    fltIconRect.Offset(-3 - CloseButtonHeight, (contentRect.Height - fltIconRect.Height) \ 2)
+                    fltIconRect.Inflate(-1, -1)
+                    DrawFltIcon(g, fltIconRect)
 
-                    Dim closeButtonRect1 As New Rectangle(contentRect.Right - CloseButtonHeight, 0, CloseButtonHeight, CloseButtonHeight)
-                    closeButtonRect1.Offset(-3, (contentRect.Height - closeButtonRect1.Height) \ 2)
-                    closeButtonRect1.Inflate(-1, -1)
-                    DrawEmgIcon(g, closeButtonRect1)
+                    Dim emgIconRect As New Rectangle(contentRect.Right - CloseButtonHeight, 0, CloseButtonHeight, CloseButtonHeight)
+                    emgIconRect.Offset(-3, (contentRect.Height - emgIconRect.Height) \ 2)
+                    emgIconRect.Inflate(-1, -1)
+                    DrawEmgIcon(g, emgIconRect)
 
                 ElseIf bTagEmg Then
-                    Dim closeButtonRect As New Rectangle(contentRect.Right - CloseButtonHeight, 0, CloseButtonHeight, CloseButtonHeight)
-                    closeButtonRect.Offset(-3, (contentRect.Height - closeButtonRect.Height) \ 2)
-                    closeButtonRect.Inflate(-1, -1)
-                    DrawEmgIcon(g, closeButtonRect)
+                    Dim emgIconRect As New Rectangle(contentRect.Right - CloseButtonHeight, 0, CloseButtonHeight, CloseButtonHeight)
+                    emgIconRect.Offset(-3, (contentRect.Height - emgIconRect.Height) \ 2)
+                    emgIconRect.Inflate(-1, -1)
+                    DrawEmgIcon(g, emgIconRect)
                 ElseIf bTagFlt Then
-                    Dim closeButtonRect As New Rectangle(contentRect.Right - CloseButtonHeight, 0, CloseButtonHeight, CloseButtonHeight)
-                    closeButtonRect.Offset(-3, (contentRect.Height - closeButtonRect.Height) \ 2)
-                    closeButtonRect.Inflate(-1, -1)
-                    DrawFltIcon(g, closeButtonRect)
+                    Dim fltIconRect As New Rectangle(contentRect.Right - CloseButtonHeight, 0, CloseButtonHeight, CloseButtonHeight)
+                    fltIconRect.Offset(-3, (contentRect.Height - fltIconRect.Height) \ 2)
+                    fltIconRect.Inflate(-1, -1)
+                    DrawFltIcon(g, fltIconRect)
                 End If
 
                 ' The close button is drawn only on the selected tab or the tab under the pointer.
