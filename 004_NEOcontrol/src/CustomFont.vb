@@ -41,7 +41,6 @@ Module CustomFont
             _pfc.AddMemoryFont(fntData, fontResource.Length)
             Marshal.FreeCoTaskMem(fntData)
         Catch ex As Exception
-            Dim e2 As Exception = ex
         End Try
     End Sub
 

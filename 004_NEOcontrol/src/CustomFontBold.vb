@@ -41,7 +41,6 @@ Module CustomFontBold
             _pfc.AddMemoryFont(fntData, fontResource.Length)
             Marshal.FreeCoTaskMem(fntData)
         Catch ex As Exception
-            Dim e2 As Exception = ex
         End Try
     End Sub
 
