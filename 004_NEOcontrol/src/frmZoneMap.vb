@@ -317,9 +317,9 @@ Public Class frmZoneMap
     '*************SERIALIZE MAP AND UPDATE FROM LOADED MAP (INITIALIZE)************
     Public Sub GetObjectData(ByVal info As SerializationInfo, ByVal context As StreamingContext) Implements ISerializable.GetObjectData
         'map properties
-        Dim z() As ZoneWidget2.ZoneWidget2 = Zones.Values.ToArray
+        Dim widgets() As ZoneWidget2.ZoneWidget2 = Zones.Values.ToArray
         ' Only the widgets are stored; their keys are rebuilt from ZoneId on load.
-        info.AddValue(MapSrlzParams.Zones, z, z.GetType())
+        info.AddValue(MapSrlzParams.Zones, widgets, widgets.GetType())
         Dim base64Img As String = String.Empty
         If _img IsNot Nothing Then
             ' Stored as base64 JPEG text. JPEG is lossy and has no alpha channel, so a reloaded
@@ -1007,18 +1007,18 @@ Public Class frmZoneMap
     End Sub
 
     Private Sub rectSelection_Paint(sender As Object, e As System.Windows.Forms.PaintEventArgs) Handles rectSelection.Paint
-        Dim dc As New Pen(Brushes.White)
+        Dim dashPen As New Pen(Brushes.White)
         ' As a Static, wstep survives between calls and cycles 1 to 4, shifting the dash pattern
         ' on each repaint.
         Static wstep As Byte = 1
         Const sidestep As Byte = 5
-        dc.DashPattern = New Single() {wstep, sidestep, 5 - wstep}
-        e.Graphics.DrawRectangle(dc, rectSelection.Left, rectSelection.Top, rectSelection.Width, rectSelection.Height)
+        dashPen.DashPattern = New Single() {wstep, sidestep, sidestep - wstep}
+        e.Graphics.DrawRectangle(dashPen, rectSelection.Left, rectSelection.Top, rectSelection.Width, rectSelection.Height)
         wstep += 1
         If wstep > sidestep - 1 Then
             wstep = 1
         End If
-        dc.Dispose()
+        dashPen.Dispose()
     End Sub
 
     Private Sub hWzMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
