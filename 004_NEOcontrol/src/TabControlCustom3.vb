@@ -364,12 +364,12 @@ Public Class TabControlCustom3
 
             If id = HotTabIndex Then
                 Dim rectStroke As Pen = Pens.DimGray
-                Dim rectBounds_2 As Rectangle = GetTabRect(id)
-                rectBounds_2.Inflate(-Padding.X, -Padding.Y)
-                rectBounds_2.Height = rectBounds_2.Height - 1
-                rectBounds_2.Width = rectBounds_2.Width - 1
-                rectBounds_2.Offset(3, 0)
-                graphics.DrawRectangle(rectStroke, rectBounds_2)
+                Dim hotRect As Rectangle = GetTabRect(id)
+                hotRect.Inflate(-Padding.X, -Padding.Y)
+                hotRect.Height = hotRect.Height - 1
+                hotRect.Width = hotRect.Width - 1
+                hotRect.Offset(3, 0)
+                graphics.DrawRectangle(rectStroke, hotRect)
             End If
         End If
     End Sub
