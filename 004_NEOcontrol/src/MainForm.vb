@@ -1451,13 +1451,13 @@ L0:
 
 	Private Function foGetLayoutParametersSerializationObject(paramString As String) As clsLayoutParameters
 		Dim ms As MemoryStream = Nothing
-		Dim _bytes() As Byte
+		Dim bytes() As Byte
 		Dim sw As StreamWriter = Nothing
 		Try
 			Dim s As New System.Runtime.Serialization.Json.DataContractJsonSerializer(GetType(clsLayoutParameters))
 			ms = New MemoryStream
-			_bytes = New UTF8Encoding().GetBytes(paramString)
-			ms.Write(_bytes, 0, _bytes.Length)
+			bytes = New UTF8Encoding().GetBytes(paramString)
+			ms.Write(bytes, 0, bytes.Length)
 			sw = New StreamWriter(ms)
 			ms.Position = 0
 			Return DirectCast(s.ReadObject(ms), clsLayoutParameters)
@@ -1470,7 +1470,7 @@ L0:
 				ms.Close()
 				ms = Nothing
 			End If
-			_bytes = Nothing
+			bytes = Nothing
 			If Not sw Is Nothing Then
 				sw.Close
 				sw = Nothing

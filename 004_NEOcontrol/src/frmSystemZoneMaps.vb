@@ -243,14 +243,14 @@ Public Class frmSystemZoneMaps
 
         stream.Position = 0
         Dim sr As New System.IO.StreamReader(stream) ' you should use streamreader
-        Dim ss As String
-        ss = sr.ReadToEnd
+        Dim xml As String
+        xml = sr.ReadToEnd
         stream.Close()
         stream = Nothing
         sr.Close()
         ' The persist string is the base DockContent persist string, a comma, then the XML of the
         ' maps, selected tab and volume flag.
-        s &= "," & ss
+        s &= "," & xml
         serializer = Nothing
 
         Return s
