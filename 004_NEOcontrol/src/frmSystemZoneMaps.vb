@@ -156,7 +156,7 @@ Public Class frmSystemZoneMaps
                 AddHandler mapTab.TextChanged, AddressOf tpZones_TextChanged
                 mapTab.Text = map.Text ' имя 
                 mapTab.ToolTipText = mapTab.Text.Trim
-                mapTab.Tag = 0
+                mapTab.Tag = TabControlCustom3.cTAG_NOTHING
 
                 ' add map name
                 map.TopLevel = False
@@ -674,7 +674,7 @@ Public Class frmSystemZoneMaps
                         AddHandler mapTab.TextChanged, AddressOf tpZones_TextChanged
                         mapTab.Text = ZoneMapProperties.tbxName.Text ' имя 
                         mapTab.ToolTipText = mapTab.Text.Trim
-                        mapTab.Tag = 0
+                        mapTab.Tag = TabControlCustom3.cTAG_NOTHING
                         mapTab.ImageIndex = 1
 
                         ' add map tab
@@ -867,9 +867,9 @@ Public Class frmSystemZoneMaps
                             ' Bit 0 of the tab Tag marks a tab that has selected zones. The bit is
                             ' set or cleared only when it needs to change, and other bits are
                             ' kept. For example, 2 becomes 3 and 3 becomes 2.
-                            map.Parent.Tag = If(map.Parent.Tag And 1, map.Parent.Tag, map.Parent.Tag + 1)
+                            map.Parent.Tag = If(map.Parent.Tag And TabControlCustom3.cTAG_SELECTED_ITEMS, map.Parent.Tag, map.Parent.Tag + TabControlCustom3.cTAG_SELECTED_ITEMS)
                         Else
-                            map.Parent.Tag = If(map.Parent.Tag And 1, map.Parent.Tag - 1, map.Parent.Tag)
+                            map.Parent.Tag = If(map.Parent.Tag And TabControlCustom3.cTAG_SELECTED_ITEMS, map.Parent.Tag - TabControlCustom3.cTAG_SELECTED_ITEMS, map.Parent.Tag)
                         End If
                     End If
                 Next
@@ -1160,9 +1160,9 @@ Public Class frmSystemZoneMaps
                     map.pZoneSelection(ids, True)
                     If map.Parent IsNot Nothing Then
                         If map.SelectedZonesCount > 0 Then
-                            map.Parent.Tag = If(map.Parent.Tag And 1, map.Parent.Tag, map.Parent.Tag + 1)
+                            map.Parent.Tag = If(map.Parent.Tag And TabControlCustom3.cTAG_SELECTED_ITEMS, map.Parent.Tag, map.Parent.Tag + TabControlCustom3.cTAG_SELECTED_ITEMS)
                         Else
-                            map.Parent.Tag = If(map.Parent.Tag And 1, map.Parent.Tag - 1, map.Parent.Tag)
+                            map.Parent.Tag = If(map.Parent.Tag And TabControlCustom3.cTAG_SELECTED_ITEMS, map.Parent.Tag - TabControlCustom3.cTAG_SELECTED_ITEMS, map.Parent.Tag)
                         End If
                     End If
                 End If
@@ -1217,9 +1217,9 @@ Public Class frmSystemZoneMaps
                             If CType(ctrl, frmZoneMap).SelectedZonesCount > 0 Then
                                 ' Unlike the selection handlers, this sets Tag to exactly 1 or 0.
                                 ' Any other bits are discarded.
-                                wTabPage.Tag = 1
+                                wTabPage.Tag = TabControlCustom3.cTAG_SELECTED_ITEMS
                             Else
-                                wTabPage.Tag = 0
+                                wTabPage.Tag = TabControlCustom3.cTAG_NOTHING
                             End If
                         End If
                     Next
