@@ -378,7 +378,7 @@ Public Class TabControlCustom3
         Dim selected As Boolean = id = Me.SelectedIndex OrElse id = HotTabIndex
         ' TabAlignment.Left is 2 and Right is 3, so values of 2 and above mean the tabs are
         ' vertical.
-        Dim vertical As Boolean = CInt(Me.Alignment) >= 2
+        Dim vertical As Boolean = Me.Alignment >= TabAlignment.Left
 
         Dim flagVal As Object = TabPages(id).Tag
         If flagVal Is Nothing Then
