@@ -28,7 +28,7 @@ Module Utils
     End Property
 
     Public Function GetFontForTextBoxHeight(ByVal TextBoxHeight As Integer, ByVal OriginalFont As Font) As Font
-        Dim Height As Single = CSng(TextBoxHeight)
+        Dim Height As Single = TextBoxHeight
         Dim fnt As Font
         ' Pixel units let the new size be worked out directly from the box height in pixels,
         ' whatever the screen DPI.
@@ -36,8 +36,8 @@ Module Utils
         ' Clamping to 8 keeps (Height - 7) at least 1, so the em size passed to Font stays
         ' positive. A smaller height would give a zero or negative size, which Font rejects.
         If (Height < 8) Then Height = 8
-        Dim emHeight As Single = CSng(fnt.FontFamily.GetEmHeight(fnt.Style))
-        Dim spacing As Single = CSng(fnt.FontFamily.GetLineSpacing(fnt.Style))
+        Dim emHeight As Single = fnt.FontFamily.GetEmHeight(fnt.Style)
+        Dim spacing As Single = fnt.FontFamily.GetLineSpacing(fnt.Style)
         ' Scales the usable height (box height minus 7 px) from line spacing down to em height.
         ' For example, a 27 px box with em height 2048 and line spacing 2560 gives 20 * 2048 /
         ' 2560 = 16 px.
