@@ -353,8 +353,8 @@ Public Class MainForm
 		AddHandler frmEvents.FormClosed, Sub() hEventsFormClose()
 		frmEvents.CloseButton = configMode
 		frmEvents.CloseButtonVisible = configMode
-		AddHandler frmEvents.evSendUdpTextCommand, AddressOf hFrmEventsSendUpdTextCmd
-		AddHandler frmEvents.evSendUdpBinCommand, AddressOf hFrmEventsSendUpdBinCmd
+		AddHandler frmEvents.evSendUdpTextCommand, AddressOf hFrmEventsSendUdpTextCmd
+		AddHandler frmEvents.evSendUdpBinCommand, AddressOf hFrmEventsSendUdpBinCmd
 
 		frmEvents.ShowIcon = True
 		frmEvents.Show(dockPanel, DockState.DockLeft)
@@ -844,14 +844,14 @@ L0:
 		pUpdateMainZoneVolumeControls()
     End Sub
 
-    Private Sub hFrmEventsSendUpdTextCmd(cmd As String)
+    Private Sub hFrmEventsSendUdpTextCmd(cmd As String)
         Try
             nbSystem.pSendUdpTextCmd(cmd)
         Catch ex As Exception
         End Try
     End Sub
 
-    Private Sub hFrmEventsSendUpdBinCmd(cmd() As Byte)
+    Private Sub hFrmEventsSendUdpBinCmd(cmd() As Byte)
         Try
             nbSystem.pSendUdpBinCmd(cmd)
         Catch ex As Exception
