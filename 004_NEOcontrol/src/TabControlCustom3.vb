@@ -48,13 +48,13 @@ Public Class TabControlCustom3
     ''' <summary>
     ''' Fill and text background for an unselected tab whose Tag has cTAG_SELECTED_ITEMS set.
     ''' </summary>
-    Dim _defaultTaggedSelectionColor As Color = Color.FromArgb(215, 215, 255)
+    Dim _taggedSelectionColor As Color = Color.FromArgb(215, 215, 255)
     Public Property TaggedSelectionColor() As Color
         Get
-            Return _defaultTaggedSelectionColor
+            Return _taggedSelectionColor
         End Get
         Set(ByVal value As Color)
-            _defaultTaggedSelectionColor = value
+            _taggedSelectionColor = value
         End Set
     End Property
 
@@ -351,7 +351,7 @@ Public Class TabControlCustom3
                 tagSelected = (flagVal And cTAG_SELECTED_ITEMS)
             End If
             If tagSelected Then
-                rectFill = New SolidBrush(_defaultTaggedSelectionColor)
+                rectFill = New SolidBrush(_taggedSelectionColor)
             Else
                 rectFill = New SolidBrush(Color.FromArgb(200, 200, 200))
             End If
@@ -450,7 +450,7 @@ Public Class TabControlCustom3
 
                 Using boldFont As New Font(Font, FontStyle.Bold)
                     If bTagSelected And (id <> SelectedIndex) Then
-                        textBackColor = _defaultTaggedSelectionColor
+                        textBackColor = _taggedSelectionColor
                         TextRenderer.DrawText(g, TabPages(id).Text, boldFont, textRect, textForeColor, textBackColor, textFlags)
                     Else
                         TextRenderer.DrawText(g, TabPages(id).Text, boldFont, textRect, textForeColor, textBackColor, textFlags)
