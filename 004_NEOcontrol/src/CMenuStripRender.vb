@@ -177,19 +177,16 @@ Public Class CustomMenuStripRenderer
         If e.Item.Selected Then
 
             Dim bg As SolidBrush
-            Dim br As Pen
 
             ' Pressed, enabled buttons get a black fill. OnRenderItemText gives selected, pressed
             ' items on such strips white text.
             If e.Item.Pressed And e.Item.Enabled Then
 
                 bg = New SolidBrush(Color.Black)
-                br = New Pen(Color.White)
 
             Else
 
                 bg = New SolidBrush(Color.FromArgb(180, 180, 180))
-                br = New Pen(Color.Black)
 
             End If
 
@@ -207,7 +204,6 @@ Public Class CustomMenuStripRenderer
             Finally
 
                 bg.Dispose()
-                br.Dispose()
                 p.Dispose()
 
             End Try
@@ -221,8 +217,6 @@ Public Class CustomMenuStripRenderer
 
             Dim endColor As Color = Color.FromArgb(128, 128, 128)
             Dim startColor As Color = Color.White
-
-            Dim mb As New Pen(Color.Black)
 
             Dim p As New Pen(Color.FromArgb(128, 128, 128))
 
@@ -244,7 +238,6 @@ Public Class CustomMenuStripRenderer
 
             Finally
 
-                mb.Dispose()
                 p.Dispose()
 
             End Try
@@ -317,7 +310,6 @@ Public Class CustomMenuStripRenderer
     Protected Overrides Sub OnRenderItemText(ByVal e As ToolStripItemTextRenderEventArgs)
 
         Dim tsi As ToolStripItem = e.Item
-        Dim g As Graphics = e.Graphics
         Dim textColor As Color = e.TextColor
         ' The font size follows the item, but the style is always Regular, so bold or italic set
         ' on an item is not shown.
@@ -329,7 +321,6 @@ Public Class CustomMenuStripRenderer
         ' Non-drop-down text is laid out in a box the size of the whole strip, so it is not cut
         ' off at the item's width.
         Dim rect As New Rectangle(e.ToolStrip.Location, e.ToolStrip.Size)
-        Dim tFormat As TextFormatFlags = e.TextFormat
 
         If tsi.Enabled Then
 
@@ -362,8 +353,6 @@ Public Class CustomMenuStripRenderer
             ' GetType comparison is exact, so strips derived from ToolStrip take this branch and
             ' only a plain ToolStrip owner falls to the other.
             If e.ToolStrip.IsDropDown And (e.Item.Owner.GetType() IsNot GetType(ToolStrip)) Then
-
-                tFormat += TextFormatFlags.Left
 
                 Dim sf As StringFormat = New StringFormat()
                 sf.LineAlignment = (System.Drawing.StringAlignment.Center Or System.Drawing.StringAlignment.Near)
