@@ -320,7 +320,6 @@ Public Class frmSystemZoneMaps
     Private Sub frmSystemZoneMaps_DockStateChanged(sender As Object, e As System.EventArgs) Handles Me.DockStateChanged
 
         If Me.DockState = WeifenLuo.WinFormsUI.Docking.DockState.Float Then
-            Dim wFloatingWinow = Me.Pane?.FloatWindow
         End If
 
     End Sub
