@@ -538,13 +538,13 @@ Public Class frmSystemZoneMaps
                     Dim wTabPage As TabPage = tcZoneMaps.TabPages.Item(wTabIndex)
                     For Each ctrl As Control In wTabPage.Controls
                         If ctrl.GetType = GetType(frmZoneMap) Then
-                            Dim ZoneId As String = String.Empty
+                            Dim zoneKey As String = String.Empty
                             For i As Integer = 0 To znIds.Length - 1
                                 ' Map zone keys are zone numbers formatted as four digits, so zone
                                 ' 7 is "0007".
-                                ZoneId = String.Format("{0:0000}", znIds(i))
-                                If CType(ctrl, frmZoneMap).Zones.ContainsKey(ZoneId) Then
-                                    CType(ctrl, frmZoneMap).Zones.Item(ZoneId).ZoneMute = bMute
+                                zoneKey = String.Format("{0:0000}", znIds(i))
+                                If CType(ctrl, frmZoneMap).Zones.ContainsKey(zoneKey) Then
+                                    CType(ctrl, frmZoneMap).Zones.Item(zoneKey).ZoneMute = bMute
                                 End If
                             Next
                             Exit For
@@ -571,13 +571,13 @@ Public Class frmSystemZoneMaps
                     Dim wTabPage As TabPage = tcZoneMaps.TabPages.Item(wTabIndex)
                     For Each ctrl As Control In wTabPage.Controls
                         If ctrl.GetType = GetType(frmZoneMap) Then
-                            Dim ZoneId As String = String.Empty
+                            Dim zoneKey As String = String.Empty
                             For i As Integer = 0 To znIds.Length - 1
-                                ZoneId = String.Format("{0:0000}", znIds(i))
-                                If CType(ctrl, frmZoneMap).Zones.ContainsKey(ZoneId) Then
+                                zoneKey = String.Format("{0:0000}", znIds(i))
+                                If CType(ctrl, frmZoneMap).Zones.ContainsKey(zoneKey) Then
                                     ' gains is read in parallel with znIds and must have at least
                                     ' as many entries.
-                                    CType(ctrl, frmZoneMap).Zones.Item(ZoneId).ZoneGain = gains(i)
+                                    CType(ctrl, frmZoneMap).Zones.Item(zoneKey).ZoneGain = gains(i)
                                 End If
                             Next
                             Exit For
