@@ -103,7 +103,7 @@ Public Class frmSystemMonitor
 
         If _link Then
             pbxLINK.Image = My.Resources.ico_led_green
-            lblLink.ForeColor = Color.Black
+            lblLink.ForeColor = _label_on_color
 
             If _emg Then
                 pbxEMG.Image = My.Resources.ico_led_red
