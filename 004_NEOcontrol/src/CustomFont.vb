@@ -16,20 +16,27 @@ Module CustomFont
 
         Get
             If _pfc Is Nothing Then LoadFont()
-            ' libgdiplus built with pango can't measure a font of a private collection (FontFamilyNotFound);
-            ' the same family by name, installed on the system, serves there.
-            If _byName Then Return New Font(_pfc.Families(0).Name, Size, Style)
-            Dim fnt As New Font(_pfc.Families(0), Size, Style)
-            Try
-                Dim h As Integer = fnt.Height
-            Catch ex As ArgumentException
-                _byName = True
-                fnt = New Font(_pfc.Families(0).Name, Size, Style)
-            End Try
-            Return fnt
+            Return NewFont(_pfc, Size, Style, _byName)
         End Get
 
     End Property
+
+    ''' <summary>
+    ''' A new Font of the collection's first family, for this module and CustomFontBold. libgdiplus built
+    ''' with pango can't measure a font of a private collection (FontFamilyNotFound); the same family by
+    ''' name, installed on the system, serves there, and byName keeps that for the module's next call.
+    ''' </summary>
+    Friend Function NewFont(pfc As PrivateFontCollection, Size As Single, Style As FontStyle, ByRef byName As Boolean) As Font
+        If byName Then Return New Font(pfc.Families(0).Name, Size, Style)
+        Dim fnt As New Font(pfc.Families(0), Size, Style)
+        Try
+            Dim h As Integer = fnt.Height
+        Catch ex As ArgumentException
+            byName = True
+            fnt = New Font(pfc.Families(0).Name, Size, Style)
+        End Try
+        Return fnt
+    End Function
 
     Private Sub LoadFont()
         Try

@@ -18,17 +18,7 @@ Module CustomFontBold
         Get
             ' The font is loaded once on first use and shared afterwards.
             If _pfc Is Nothing Then LoadFont()
-            ' libgdiplus built with pango can't measure a font of a private collection (FontFamilyNotFound);
-            ' the same family by name, installed on the system, serves there.
-            If _byName Then Return New Font(_pfc.Families(0).Name, Size, Style)
-            Dim fnt As New Font(_pfc.Families(0), Size, Style)
-            Try
-                Dim h As Integer = fnt.Height
-            Catch ex As ArgumentException
-                _byName = True
-                fnt = New Font(_pfc.Families(0).Name, Size, Style)
-            End Try
-            Return fnt
+            Return NewFont(_pfc, Size, Style, _byName)
         End Get
 
     End Property

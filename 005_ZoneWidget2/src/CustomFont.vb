@@ -26,19 +26,26 @@ Friend Module CustomFont
             ' Built on first use, then kept for the module's lifetime.
             If _pfc Is Nothing Then LoadFont()
             ' Each call returns a new Font that the caller owns.
-            ' libgdiplus built with pango can't measure a font of a private collection (FontFamilyNotFound);
-            ' the same family by name, installed on the system, serves there.
-            If _byName Then Return New Drawing.Font(_pfc.Families(0).Name, Size, Style)
-            Dim fnt As New Drawing.Font(_pfc.Families(0), Size, Style)
-            Try
-                Dim h As Integer = fnt.Height
-            Catch ex As ArgumentException
-                _byName = True
-                fnt = New Drawing.Font(_pfc.Families(0).Name, Size, Style)
-            End Try
-            Return fnt
+            Return NewFont(_pfc, Size, Style, _byName)
         End Get
     End Property
+
+    ''' <summary>
+    ''' A new Font of the collection's first family, for this module and CustomFontBold. libgdiplus built
+    ''' with pango can't measure a font of a private collection (FontFamilyNotFound); the same family by
+    ''' name, installed on the system, serves there, and byName keeps that for the module's next call.
+    ''' </summary>
+    Friend Function NewFont(pfc As PrivateFontCollection, Size As Single, Style As FontStyle, ByRef byName As Boolean) As Drawing.Font
+        If byName Then Return New Drawing.Font(pfc.Families(0).Name, Size, Style)
+        Dim fnt As New Drawing.Font(pfc.Families(0), Size, Style)
+        Try
+            Dim h As Integer = fnt.Height
+        Catch ex As ArgumentException
+            byName = True
+            fnt = New Drawing.Font(pfc.Families(0).Name, Size, Style)
+        End Try
+        Return fnt
+    End Function
 
     ''' <summary>
     ''' Load custom font.

@@ -25,17 +25,7 @@ Friend Module CustomFontBold
             ' Loaded on first use; later calls reuse the same collection.
             If _pfc Is Nothing Then LoadFont()
             ' Only the first family is used; each call returns a new Font the caller owns.
-            ' libgdiplus built with pango can't measure a font of a private collection (FontFamilyNotFound);
-            ' the same family by name, installed on the system, serves there.
-            If _byName Then Return New Drawing.Font(_pfc.Families(0).Name, Size, Style)
-            Dim fnt As New Drawing.Font(_pfc.Families(0), Size, Style)
-            Try
-                Dim h As Integer = fnt.Height
-            Catch ex As ArgumentException
-                _byName = True
-                fnt = New Drawing.Font(_pfc.Families(0).Name, Size, Style)
-            End Try
-            Return fnt
+            Return NewFont(_pfc, Size, Style, _byName)
         End Get
     End Property
 
